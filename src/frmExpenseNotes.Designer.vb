@@ -1,0 +1,136 @@
+Partial Class frmExpenseNotes
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtEntry As System.Windows.Forms.TextBox
+    Friend WithEvents lblHeading As System.Windows.Forms.Label
+    Friend WithEvents butRemove As System.Windows.Forms.Button
+    Friend WithEvents butAdd As System.Windows.Forms.Button
+    Friend WithEvents inpSIP As Microsoft.WindowsCE.Forms.InputPanel
+    Friend WithEvents mnuMain As System.Windows.Forms.MainMenu
+    Friend WithEvents mnuEdit As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuEdit_Cut As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuEdit_Copy As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuEdit_Paste As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuEdit_Clear As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuName As System.Windows.Forms.MenuItem
+    Friend WithEvents butOK As System.Windows.Forms.Button
+    Friend WithEvents lstNotes As System.Windows.Forms.ListBox
+
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        'CODEGEN: This procedure is required by the Windows Form Designer
+        'Do not modify it using the code editor.
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.inpSIP = New Microsoft.WindowsCE.Forms.InputPanel
+        Me.mnuMain = New System.Windows.Forms.MainMenu
+        Me.mnuEdit = New System.Windows.Forms.MenuItem
+        Me.mnuEdit_Cut = New System.Windows.Forms.MenuItem
+        Me.mnuEdit_Copy = New System.Windows.Forms.MenuItem
+        Me.mnuEdit_Paste = New System.Windows.Forms.MenuItem
+        Me.mnuEdit_Clear = New System.Windows.Forms.MenuItem
+        Me.mnuName = New System.Windows.Forms.MenuItem
+        Me.txtEntry = New System.Windows.Forms.TextBox
+        Me.butAdd = New System.Windows.Forms.Button
+        Me.lblHeading = New System.Windows.Forms.Label
+        Me.butRemove = New System.Windows.Forms.Button
+        Me.lstNotes = New System.Windows.Forms.ListBox
+        Me.butOK = New System.Windows.Forms.Button
+        '
+        'mnuMain
+        '
+        Me.mnuMain.MenuItems.Add(Me.mnuEdit)
+        Me.mnuMain.MenuItems.Add(Me.mnuName)
+        '
+        'mnuEdit
+        '
+        Me.mnuEdit.MenuItems.Add(Me.mnuEdit_Cut)
+        Me.mnuEdit.MenuItems.Add(Me.mnuEdit_Copy)
+        Me.mnuEdit.MenuItems.Add(Me.mnuEdit_Paste)
+        Me.mnuEdit.MenuItems.Add(Me.mnuEdit_Clear)
+        Me.mnuEdit.Text = "Edit"
+        '
+        'mnuEdit_Cut
+        '
+        Me.mnuEdit_Cut.Text = "Cut"
+        '
+        'mnuEdit_Copy
+        '
+        Me.mnuEdit_Copy.Text = "Copy"
+        '
+        'mnuEdit_Paste
+        '
+        Me.mnuEdit_Paste.Text = "Paste"
+        '
+        'mnuEdit_Clear
+        '
+        Me.mnuEdit_Clear.Text = "Clear"
+        '
+        'mnuName
+        '
+        Me.mnuName.Text = "Name"
+        '
+        'txtEntry
+        '
+        Me.txtEntry.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
+        Me.txtEntry.Location = New System.Drawing.Point(12, 25)
+        Me.txtEntry.MaxLength = 100
+        Me.txtEntry.Size = New System.Drawing.Size(216, 21)
+        Me.txtEntry.Text = ""
+        '
+        'butAdd
+        '
+        Me.butAdd.Enabled = False
+        Me.butAdd.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
+        Me.butAdd.Location = New System.Drawing.Point(12, 51)
+        Me.butAdd.Size = New System.Drawing.Size(63, 24)
+        Me.butAdd.Text = "Add"
+        '
+        'lblHeading
+        '
+        Me.lblHeading.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.lblHeading.Location = New System.Drawing.Point(9, 3)
+        Me.lblHeading.Size = New System.Drawing.Size(222, 18)
+        Me.lblHeading.Text = "Expense Log Notes"
+        Me.lblHeading.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'butRemove
+        '
+        Me.butRemove.Enabled = False
+        Me.butRemove.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
+        Me.butRemove.Location = New System.Drawing.Point(89, 51)
+        Me.butRemove.Size = New System.Drawing.Size(63, 24)
+        Me.butRemove.Text = "Remove"
+        '
+        'lstNotes
+        '
+        Me.lstNotes.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
+        Me.lstNotes.Location = New System.Drawing.Point(12, 80)
+        Me.lstNotes.Size = New System.Drawing.Size(216, 182)
+        '
+        'butOK
+        '
+        Me.butOK.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
+        Me.butOK.Location = New System.Drawing.Point(165, 51)
+        Me.butOK.Size = New System.Drawing.Size(63, 24)
+        Me.butOK.Text = "OK"
+        '
+        'frmExpenseNotes
+        '
+        Me.Controls.Add(Me.butOK)
+        Me.Controls.Add(Me.lblHeading)
+        Me.Controls.Add(Me.lstNotes)
+        Me.Controls.Add(Me.butRemove)
+        Me.Controls.Add(Me.txtEntry)
+        Me.Controls.Add(Me.butAdd)
+        Me.MaximizeBox = False
+        Me.Menu = Me.mnuMain
+        Me.MinimizeBox = False
+
+    End Sub
+
+End Class
