@@ -15,9 +15,9 @@ Public Class frmExpenseTotals
     End Sub
 
     Private Sub frmExpenseTotals_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
-        ' Only a repaint spanning the full form width redraws the table and runs the queries;
+        ' Only a repaint spanning the full client width redraws the table and runs the queries;
         ' narrower repaints draw nothing here.
-        If e.ClipRectangle.Width <> Me.Width Then
+        If e.ClipRectangle.Width <> Me.ClientSize.Width Then
             Exit Sub
         End If
 
@@ -166,5 +166,10 @@ Public Class frmExpenseTotals
             System.Windows.Forms.Cursor.Current = Cursors.Default
         End Try
 
+    End Sub
+
+    Private Sub frmExpenseTotals_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+        ' Clears the shared reference so it no longer points at the closed form.
+        g_frmExpenseTotals = Nothing
     End Sub
 End Class

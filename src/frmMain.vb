@@ -54,6 +54,10 @@ Public Class frmMain
             If g_iScreenState = SCREEN_STATE_NORMAL Then
                 SetButtons(False)
             End If
+            ' A database that frmImport assigned while none was is loaded as if it were selected.
+            If g_iScreenState = SCREEN_STATE_NO_DB And g_cDB_FName <> "" Then
+                LoadDatabase(g_cDB_FName)
+            End If
         End If
         HelpEx.SetHelp("\Windows\TripMateHelp.htm#Main_Contents")
     End Sub
@@ -250,33 +254,37 @@ Public Class frmMain
                 Dim cFileName As String = .FileName
                 ' Picking the file already in use changes nothing.
                 If cFileName <> g_cDB_FName Then
-                    g_cDB_FName = cFileName
-                    g_sqlConn.ConnectionString = "Data Source=" & g_cDB_FName
-                    If CheckDBFName() Then
-                        'Save the DB Name in the registry
-                        Dim regKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Obvomex\TripMate", True)
-                        regKey.SetValue("DB File", g_cDB_FName)
-                        regKey.Close()
-
-                        SelectVehicleToUse()
-                        SetVehicle()
-                        ' The newly loaded vehicle becomes the previous vehicle as well.
-                        g_iPrevVehicleID = g_iVehicleID
-                        SetButtons(False)
-                        ' When a cleanup is due, CleanTest has already switched to the CLEAN_DB
-                        ' state and started the timer.
-                        If Not CleanTest() Then
-                            g_iScreenState = SCREEN_STATE_NORMAL
-                            Invalidate()
-                        End If
-                    Else
-                        g_cDB_FName = ""
-                        g_iScreenState = SCREEN_STATE_NO_DB
-                    End If
+                    LoadDatabase(cFileName)
                 End If
             End If
             g_bModalDialog = False
         End With
+    End Sub
+
+    Private Sub LoadDatabase(ByVal cFileName As String)
+        g_cDB_FName = cFileName
+        g_sqlConn.ConnectionString = "Data Source=" & g_cDB_FName
+        If CheckDBFName() Then
+            'Save the DB Name in the registry
+            Dim regKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Obvomex\TripMate", True)
+            regKey.SetValue("DB File", g_cDB_FName)
+            regKey.Close()
+
+            SelectVehicleToUse()
+            SetVehicle()
+            ' The newly loaded vehicle becomes the previous vehicle as well.
+            g_iPrevVehicleID = g_iVehicleID
+            SetButtons(False)
+            ' When a cleanup is due, CleanTest has already switched to the CLEAN_DB
+            ' state and started the timer.
+            If Not CleanTest() Then
+                g_iScreenState = SCREEN_STATE_NORMAL
+                Invalidate()
+            End If
+        Else
+            g_cDB_FName = ""
+            g_iScreenState = SCREEN_STATE_NO_DB
+        End If
     End Sub
 
     Private Sub mnuSettings_About_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSettings_About.Click
@@ -820,10 +828,10 @@ Public Class frmMain
         With dlgSaveFile
             Dim iPos As Integer
             If g_cDB_FName <> "" Then
-                ' InStrRev is 1-based. For "\My Documents\Trip.sdf" it returns 14. Substring(0,
-                ' 13) gives "\My Documents" without the backslash, and Substring(14) gives
+                ' InStrRev is 1-based. For "/My Documents/Trip.sdf" it returns 14. Substring(0,
+                ' 13) gives "/My Documents" without the separator, and Substring(14) gives
                 ' "Trip.sdf".
-                iPos = InStrRev(g_cDB_FName, "\")
+                iPos = InStrRev(g_cDB_FName, Path.DirectorySeparatorChar)
                 .InitialDirectory = g_cDB_FName.Substring(0, iPos - 1)
                 .FileName = g_cDB_FName.Substring(iPos)
             Else
@@ -959,7 +967,7 @@ Public Class frmMain
         With dlgSaveFile
             Dim iPos As Integer
             If g_cDB_FName <> "" Then
-                iPos = InStrRev(g_cDB_FName, "\")
+                iPos = InStrRev(g_cDB_FName, Path.DirectorySeparatorChar)
                 .InitialDirectory = g_cDB_FName.Substring(0, iPos - 1)
                 cExportName = g_cDB_FName.Substring(iPos)
                 ' This strips the extension. "Trip.sdf" gives a dot at 5, and Substring(0, 4)

@@ -25,7 +25,7 @@ Public Class frmTripTotals
 
         ' NOTE: This handler gets called twice, not sure why, so filter on clip rectangle
         '       to draw only once.
-        If e.ClipRectangle.Width = Me.Width Then
+        If e.ClipRectangle.Width = Me.ClientSize.Width Then
 
             Dim pen As System.Drawing.Pen
             Dim brush As System.Drawing.SolidBrush
@@ -181,4 +181,9 @@ Public Class frmTripTotals
 
     End Sub
 
+
+    Private Sub frmTripTotals_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+        ' Clears the shared reference so it no longer points at the closed form.
+        g_frmTripTotals = Nothing
+    End Sub
 End Class
