@@ -202,6 +202,7 @@ Partial Class frmMain
         '
         'frmMain
         '
+        Me.ClientSize = New System.Drawing.Size(240, 293)
         Me.Controls.Add(Me.butRegLater)
         Me.Controls.Add(Me.butRegister)
         Me.Controls.Add(Me.butContinue)

@@ -53,6 +53,8 @@ Public Class frmMain
         If Me.Text <> "" Then
             If g_iScreenState = SCREEN_STATE_NORMAL Then
                 SetButtons(False)
+                ' Another form may have changed the vehicle, so the whole screen is redrawn.
+                Invalidate()
             End If
             ' A database that frmImport assigned while none was is loaded as if it were selected.
             If g_iScreenState = SCREEN_STATE_NO_DB And g_cDB_FName <> "" Then
