@@ -53,18 +53,18 @@ Public Class frmImport
     End Sub
 
     Private Sub butImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butImport.Click
-        Dim ds As New DataSet
+        Dim ds As DataSet = ExportSchema()
         Dim cErr As String = ""
         Dim bNewDB As Boolean = g_cDB_FName = ""
         Try
             Cursor.Current = Cursors.WaitCursor
             Try
-                ds.ReadXml(txtFile.Text.Trim)
+                ds.ReadXml(txtFile.Text.Trim, XmlReadMode.IgnoreSchema)
             Catch ex As Exception
                 Err.Raise(100, , "The file is not a Trip Mate export.")
             End Try
-            If Not ds.Tables.Contains("Version") OrElse Not ds.Tables.Contains("Vehicle") Then Err.Raise(100, , "The file is not a Trip Mate export.")
-            Dim cVersion As String = ds.Tables("Version").Rows(0)("Version")
+            If ds.Tables("Version").Rows.Count = 0 Then Err.Raise(100, , "The file is not a Trip Mate export.")
+            Dim cVersion As String = "" & ds.Tables("Version").Rows(0)("Version")
             If cVersion <> "1.0" Then Err.Raise(100, , "Import file:" & vbCr & "Version detected - " & cVersion & vbCr & "Version required - 1.0")
             If bNewDB Then
                 If txtDBFile.Text.Trim = "" Then Err.Raise(100, , "Please enter a name for the new database.")
@@ -104,28 +104,25 @@ Public Class frmImport
             htVehicleID(drRow("VehicleID")) = CInt(sqlCmd.ExecuteScalar())
         Next
         For Each cTable As String In New String() {"TripLog", "ExpenseLog"}
-            If ds.Tables.Contains(cTable) Then
-                For Each drRow As DataRow In ds.Tables(cTable).Rows
-                    If cTable = "TripLog" Then
-                        sqlCmd = InsertCommand(drRow, cTable, "Date", "LocationFrom", "LocationTo", "Notes", "BusinessUse", "Start", "Finish", "DateChanged")
-                    Else
-                        sqlCmd = InsertCommand(drRow, cTable, "Date", "Notes", "Cost", "DateChanged")
-                    End If
-                    sqlCmd.Parameters.Add(New SqlCeParameter("@VehicleID", htVehicleID(drRow("VehicleID"))))
-                    sqlCmd.ExecuteNonQuery()
-                Next
-            End If
+            For Each drRow As DataRow In ds.Tables(cTable).Rows
+                If cTable = "TripLog" Then
+                    sqlCmd = InsertCommand(drRow, cTable, "Date", "LocationFrom", "LocationTo", "Notes", "BusinessUse", "Start", "Finish", "DateChanged")
+                Else
+                    sqlCmd = InsertCommand(drRow, cTable, "Date", "Notes", "Cost", "DateChanged")
+                End If
+                sqlCmd.Parameters.Add(New SqlCeParameter("@VehicleID", htVehicleID(drRow("VehicleID"))))
+                sqlCmd.ExecuteNonQuery()
+            Next
         Next
         For Each cTable As String In New String() {"TripLocation", "ExpenseNotes"}
-            If ds.Tables.Contains(cTable) Then
-                For Each drRow As DataRow In ds.Tables(cTable).Rows
-                    sqlCmd = New SqlCeCommand("SELECT COUNT(*) FROM " & cTable & " WHERE Name=@Name", g_sqlConn)
-                    sqlCmd.Parameters.Add(New SqlCeParameter("@Name", drRow("Name")))
-                    If sqlCmd.ExecuteScalar() = 0 Then InsertCommand(drRow, cTable, "Name").ExecuteNonQuery()
-                Next
-            End If
+            For Each drRow As DataRow In ds.Tables(cTable).Rows
+                sqlCmd = New SqlCeCommand("SELECT COUNT(*) FROM " & cTable & " WHERE Name=@Name", g_sqlConn)
+                sqlCmd.Parameters.Add(New SqlCeParameter("@Name", drRow("Name")))
+                If sqlCmd.ExecuteScalar() = 0 Then InsertCommand(drRow, cTable, "Name").ExecuteNonQuery()
+            Next
         Next
-        If bNewDB And ds.Tables.Contains("LastVehicle") Then
+        ' A new database also takes the exported vehicle in use.
+        If bNewDB And ds.Tables("LastVehicle").Rows.Count > 0 Then
             If htVehicleID.ContainsKey(ds.Tables("LastVehicle").Rows(0)("VehicleID")) Then
                 sqlCmd = New SqlCeCommand("DELETE FROM LastVehicle", g_sqlConn)
                 sqlCmd.ExecuteNonQuery()
@@ -137,32 +134,45 @@ Public Class frmImport
     End Sub
 
     ''' <summary>
-    ''' An INSERT of the named columns of an exported row, each value turned from its XML text
-    ''' into the column's type. Trip and expense rows get their VehicleID added by the caller.
+    ''' The tables and columns that Export Data writes, typed as in the database, so that the
+    ''' file's text is read into values of the columns' types.
+    ''' </summary>
+    Private Function ExportSchema() As DataSet
+        Dim ds As New DataSet
+        Dim acTables() As String = {"Vehicle:VehicleID,Name,BusinessUse,FuelUnits,DistanceUnits,PerformanceUnits,CostUnits,Odometer,Notes,DateChanged", _
+            "TripLog:VehicleID,Date,LocationFrom,LocationTo,Notes,BusinessUse,Start,Finish,DateChanged", _
+            "ExpenseLog:VehicleID,Date,Notes,Cost,DateChanged", "TripLocation:Name", "ExpenseNotes:Name", "LastVehicle:VehicleID", "Version:Version"}
+        For Each cTable As String In acTables
+            Dim dt As DataTable = ds.Tables.Add(cTable.Split(":")(0))
+            For Each cColumn As String In cTable.Split(":")(1).Split(",")
+                Select Case cColumn
+                    Case "Date", "DateChanged"
+                        dt.Columns.Add(cColumn, GetType(Date))
+                    Case "BusinessUse"
+                        dt.Columns.Add(cColumn, GetType(Boolean))
+                    Case "VehicleID", "FuelUnits", "DistanceUnits", "PerformanceUnits", "CostUnits"
+                        dt.Columns.Add(cColumn, GetType(Integer))
+                    Case "Odometer", "Start", "Finish"
+                        dt.Columns.Add(cColumn, GetType(Double))
+                    Case "Cost"
+                        dt.Columns.Add(cColumn, GetType(Decimal))
+                    Case Else
+                        dt.Columns.Add(cColumn, GetType(String))
+                End Select
+            Next
+        Next
+        Return ds
+    End Function
+
+    ''' <summary>
+    ''' An INSERT of the named columns of an exported row. Trip and expense rows get their
+    ''' VehicleID added by the caller.
     ''' </summary>
     Private Function InsertCommand(ByVal drRow As DataRow, ByVal cTable As String, ByVal ParamArray acColumns() As String) As SqlCeCommand
         Dim bLog As Boolean = cTable.EndsWith("Log")
         Dim sqlCmd As New SqlCeCommand("INSERT INTO " & cTable & " (" & IIf(bLog, "VehicleID,", "") & String.Join(",", acColumns) & ") VALUES (" & IIf(bLog, "@VehicleID,", "") & "@" & String.Join(",@", acColumns) & ")", g_sqlConn)
         For Each cColumn As String In acColumns
-            Dim objValue As Object = DBNull.Value
-            If drRow.Table.Columns.Contains(cColumn) AndAlso Not IsDBNull(drRow(cColumn)) Then
-                Dim cValue As String = drRow(cColumn)
-                Select Case cColumn
-                    Case "Date", "DateChanged"
-                        objValue = XmlConvert.ToDateTime(cValue, XmlDateTimeSerializationMode.Local)
-                    Case "BusinessUse"
-                        objValue = XmlConvert.ToBoolean(cValue)
-                    Case "FuelUnits", "DistanceUnits", "PerformanceUnits", "CostUnits"
-                        objValue = XmlConvert.ToInt32(cValue)
-                    Case "Odometer", "Start", "Finish"
-                        objValue = XmlConvert.ToDouble(cValue)
-                    Case "Cost"
-                        objValue = XmlConvert.ToDecimal(cValue)
-                    Case Else
-                        objValue = cValue
-                End Select
-            End If
-            sqlCmd.Parameters.Add(New SqlCeParameter("@" & cColumn, objValue))
+            sqlCmd.Parameters.Add(New SqlCeParameter("@" & cColumn, drRow(cColumn)))
         Next
         Return sqlCmd
     End Function

@@ -177,6 +177,11 @@ Public Class frmMain
         Else
             g_iScreenState = CheckDate(dExpDate)
         End If
+        ' A cleanup that CleanTest found due above still runs on the timer when the key or the
+        ' trial leaves the normal screen.
+        If g_iScreenState = SCREEN_STATE_NORMAL And m_cTestDate > g_cLastDate Then
+            g_iScreenState = SCREEN_STATE_CLEAN_DB
+        End If
     End Sub
 
     ''' <summary>

@@ -1,0 +1,94 @@
+Imports OpenNETCF.Win32
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class StartupTests
+
+    Private Shared Sub SetDBFile(ByVal cFName As String)
+        Dim regKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Obvomex\TripMate")
+        regKey.SetValue("DB File", cFName)
+        regKey.Close()
+    End Sub
+
+    <Fact>
+    Public Sub StartsWithoutDatabase_CreatesOne_AndOpensItAtNextStart()
+        NewDatabase()
+        SetDBFile("")
+        Dim lstShown As List(Of String) = Nothing
+        Dim frm As frmMain = StartMain(lstShown)
+        Assert.Contains("days remaining during your trial period", lstShown(0))
+        Assert.Equal(SCREEN_STATE_NO_DB, g_iScreenState)
+        Assert.True(frm.butCreate.Visible)
+
+        Dim cFName As String = TempPath("Created.sdf")
+        Answering(Sub()
+                      frm.butCreate.PerformClick()
+                      PumpUntil(Function() g_iScreenState = SCREEN_STATE_NORMAL)
+                  End Sub, cFName)
+        Assert.Equal(SCREEN_STATE_NORMAL, g_iScreenState)
+        Assert.Equal("1.0", Scalar("SELECT Version FROM Version"))
+        Assert.Equal("None", g_cVehicleName)
+        frm.Dispose()
+
+        StartMain(lstShown)
+        Assert.Equal(SCREEN_STATE_NORMAL, g_iScreenState)
+        Assert.Equal(cFName, g_cDB_FName)
+    End Sub
+
+    <Fact>
+    Public Sub SelectRefusesAFileThatIsNotADatabase()
+        NewDatabase()
+        SetDBFile("")
+        Dim frm As frmMain = StartMain(Nothing)
+        Dim cFName As String = TempPath("NotADatabase.sdf")
+        File.WriteAllText(cFName, "plain text, not a database")
+        Dim lstShown As List(Of String) = Answering(Sub() frm.butSelect.PerformClick(), cFName, "OK")
+        Assert.Contains("not a database", lstShown(1))
+        Assert.Equal(SCREEN_STATE_NO_DB, g_iScreenState)
+        Assert.Equal("", g_cDB_FName)
+    End Sub
+
+    <Fact>
+    Public Sub RegisterRefusesAWrongKey_AndTheTilesOpenTheirForms()
+        SetDBFile(NewDatabase())
+        Dim frm As frmMain = StartMain(Nothing)
+        Assert.Equal(SCREEN_STATE_NORMAL, g_iScreenState)
+        ' A tap on the Fuel Fill Up tile, lifted over the same tile.
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, 20, 160, 0)
+        Raise(frm, "OnMouseDown", e)
+        Raise(frm, "OnMouseUp", e)
+        Assert.True(g_frmEconomy IsNot Nothing AndAlso g_frmEconomy.Visible)
+
+        frm.mnuSettings_Register.PerformClick()
+        Pump()
+        Assert.Equal(SCREEN_STATE_REGISTER, g_iScreenState)
+        frm.txtProdKey.Text = "ABCDEF-GHJKLM-NPQRST-UVWXYZ"
+        Dim lstShown As List(Of String) = Answering(Sub() frm.butRegister.PerformClick())
+        Assert.Equal({"Product Key is invalid."}, lstShown)
+        Assert.Equal("", CStr(Registry.CurrentUser.OpenSubKey("Software\Obvomex\TripMate", False).GetValue("PRK", "")))
+    End Sub
+
+    <Fact>
+    Public Sub MonthlyCleanUpRemovesOldRowsAndCompacts()
+        Dim cFName As String = NewDatabase()
+        UseVehicle("Car")
+        Dim cOld As String = Now.AddMonths(-14).ToString("yyyy-MM-dd")
+        Dim cRecent As String = Now.AddDays(-1).ToString("yyyy-MM-dd")
+        Scalar("INSERT INTO TripLog (VehicleID,Date,LocationFrom,LocationTo,BusinessUse,Start,Finish) VALUES (1,'" & cOld & "','A','B',0,1,2)")
+        Scalar("INSERT INTO TripLog (VehicleID,Date,LocationFrom,LocationTo,BusinessUse,Start,Finish) VALUES (1,'" & cRecent & "','B','C',0,2,3)")
+        Scalar("INSERT INTO ExpenseLog (VehicleID,Date,Notes,Cost) VALUES (1,'" & cOld & "','Fuel',10)")
+        Scalar("INSERT INTO ExpenseLog (VehicleID,Date,Notes,Cost) VALUES (1,'" & cRecent & "','Fuel',20)")
+        Scalar("UPDATE LastCompacted SET LastDate='" & Now.AddMonths(-1).ToString("yyyyMM") & "'")
+        SetDBFile(cFName)
+
+        StartMain(Nothing)
+        PumpUntil(Function() g_iScreenState = SCREEN_STATE_NORMAL AndAlso g_cLastDate = Now.ToString("yyyyMM"))
+        Assert.Equal(Now.ToString("yyyyMM"), Scalar("SELECT LastDate FROM LastCompacted"))
+        Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM TripLog"))
+        Assert.Equal("C", Scalar("SELECT LocationTo FROM TripLog"))
+        Assert.Equal(20D, Scalar("SELECT SUM(Cost) FROM ExpenseLog"))
+        Assert.False(File.Exists(cFName & ".tmp"))
+        Assert.Equal("Car", g_cVehicleName)
+    End Sub
+
+End Class
