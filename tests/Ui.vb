@@ -35,7 +35,7 @@ Public Module Ui
         Return frm
     End Function
 
-    Public Sub Raise(ByVal ctl As Control, ByVal cMethod As String, ByVal e As EventArgs)
+    Public Sub Raise(ByVal ctl As Object, ByVal cMethod As String, ByVal e As EventArgs)
         ctl.GetType.GetMethod(cMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, New Object() {e})
     End Sub
 

@@ -1,0 +1,122 @@
+Public Class TripTests
+
+    ''' <summary>Opens the trip editor as the log or the main screen does, and fills it in.</summary>
+    Private Shared Function EditTrip(ByVal iLogID As Integer, ByVal cFrom As String, ByVal cTo As String, ByVal cFinish As String) As frmTripEdit
+        If g_frmTripEdit Is Nothing Then g_frmTripEdit = New frmTripEdit
+        g_frmTripEdit.LogID = iLogID
+        Open(g_frmTripEdit)
+        g_frmTripEdit.txtFrom.Text = cFrom
+        g_frmTripEdit.txtTo.Text = cTo
+        g_frmTripEdit.txtMileageFinish.Text = cFinish
+        Return g_frmTripEdit
+    End Function
+
+    <Fact>
+    Public Sub AddToLogStartsAtTheOdometer_AndMovesItToTheFinish()
+        NewDatabase()
+        UseVehicle("Car")
+        Scalar("UPDATE Vehicle SET Odometer=1000")
+        EditTrip(0, "Home", "Work", "1030")
+        Assert.Equal("1,000.0", g_frmTripEdit.txtMileageStart.Text)
+        g_frmTripEdit.butOK.PerformClick()
+        Assert.False(g_frmTripEdit.Visible)
+        Assert.Equal(1030.0, Scalar("SELECT Odometer FROM Vehicle"))
+        Assert.Equal("Work", Scalar("SELECT LocationTo FROM TripLog WHERE Start=1000 AND Finish=1030"))
+        Assert.True(g_bTripLogChange)
+
+        ' The next trip starts where this one ended.
+        g_frmTripEdit.LogID = 0
+        Open(g_frmTripEdit)
+        Assert.Equal("1,030.0", g_frmTripEdit.txtMileageStart.Text)
+        Assert.Equal("Work", g_frmTripEdit.txtFrom.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TripsAreAddedEditedAndRemovedFromTheLog()
+        NewDatabase()
+        UseVehicle("Car")
+        Scalar("UPDATE Vehicle SET Odometer=100")
+        g_frmTripLog = Open(New frmTripLog)
+        g_frmTripLog.mnuEdit_Create.PerformClick()
+        EditTrip(-1, "Home", "Work", "120").butOK.PerformClick()
+        ' A saved entry is found again by the second it was changed in.
+        Threading.Thread.Sleep(1000)
+        g_frmTripLog.mnuEdit_Create.PerformClick()
+        EditTrip(-1, "Work", "Shop", "150").butOK.PerformClick()
+        Open(g_frmTripLog)
+        Assert.Equal(2, g_dtTrip.Rows.Count)
+        Assert.Equal("Shop", g_dtTrip.Rows(0)("LocationTo"))
+        Assert.Equal(0, g_frmTripLog.grdTrip.CurrentRowIndex)
+
+        ' The newest trip, moved back a week, takes its place below the other.
+        g_frmTripLog.mnuEdit_Edit.PerformClick()
+        Assert.Equal("Work", g_frmTripEdit.txtFrom.Text)
+        g_frmTripEdit.Controls.OfType(Of DateTimePickerControl.DatePicker).First.Value = Now.AddDays(-7)
+        g_frmTripEdit.butOK.PerformClick()
+        Assert.Equal("Shop", g_dtTrip.Rows(1)("LocationTo"))
+        Assert.Equal(1, g_frmTripLog.grdTrip.CurrentRowIndex)
+
+        g_frmTripLog.grdTrip.CurrentCell = New DataGridCell(0, 0)
+        Answering(Sub() g_frmTripLog.mnuEdit_Remove.PerformClick(), "OK")
+        Assert.Equal(1, g_dtTrip.Rows.Count)
+        Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM TripLog"))
+        Assert.Equal("Shop", Scalar("SELECT LocationTo FROM TripLog"))
+    End Sub
+
+    <Fact>
+    Public Sub LocationIsAddedAndPickedForFromAndTo()
+        NewDatabase()
+        UseVehicle("Car")
+        EditTrip(0, "", "", "")
+        g_frmTripEdit.butSelTo.PerformClick()
+        Open(g_frmTripLocations)
+        Assert.Equal("To Location", g_frmTripLocations.lblHeading.Text)
+        g_frmTripLocations.txtEntry.Text = "Office"
+        g_frmTripLocations.butAdd.PerformClick()
+        g_frmTripLocations.txtEntry.Text = "OFFICE"
+        Assert.Equal({"The Location 'OFFICE' already exists."}, Answering(Sub() g_frmTripLocations.butAdd.PerformClick()))
+        g_frmTripLocations.butOK.PerformClick()
+        Assert.Equal("OFFICE", g_frmTripEdit.txtTo.Text)
+
+        g_frmTripEdit.txtFrom.Text = ""
+        g_frmTripEdit.butSelFrom.PerformClick()
+        Assert.Equal("From Location", g_frmTripLocations.lblHeading.Text)
+        Assert.Equal({"Office"}, g_frmTripLocations.lstLocations.Items.Cast(Of String))
+        g_frmTripLocations.lstLocations.SelectedIndex = 0
+        g_frmTripLocations.butOK.PerformClick()
+        Assert.Equal("Office", g_frmTripEdit.txtFrom.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TotalsByMonthDraw_AndOpenAgainAfterClosing()
+        NewDatabase()
+        UseVehicle("Car")
+        Scalar("UPDATE Vehicle SET Odometer=10")
+        EditTrip(0, "Home", "Work", "40").butOK.PerformClick()
+        g_frmTripLog = Open(New frmTripLog)
+        g_frmTripLog.mnuEdit_Totals.PerformClick()
+        Assert.True(Totals.Drawn(g_frmTripTotals))
+        g_frmTripTotals.Close()
+        Assert.Null(g_frmTripTotals)
+        g_frmTripLog.mnuEdit_Totals.PerformClick()
+        Assert.True(g_frmTripTotals.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub SaveRefusesABadTimeAMissingLocationAndAFinishBelowStart()
+        NewDatabase()
+        UseVehicle("Car")
+        Scalar("UPDATE Vehicle SET Odometer=500")
+        EditTrip(0, "Home", "Work", "400")
+        Assert.Equal({"Finish mileage cannot be less than Start mileage."}, Answering(Sub() g_frmTripEdit.butOK.PerformClick()))
+        g_frmTripEdit.txtMileageFinish.Text = "600"
+        g_frmTripEdit.txtTo.Text = " "
+        Assert.Equal({"To location is missing."}, Answering(Sub() g_frmTripEdit.butOK.PerformClick()))
+        g_frmTripEdit.txtTo.Text = "Work"
+        g_frmTripEdit.txtTime.Text = "25:99"
+        Assert.Equal({"Invalid Time."}, Answering(Sub() g_frmTripEdit.butOK.PerformClick()))
+        Assert.True(g_frmTripEdit.Visible)
+        Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM TripLog"))
+    End Sub
+
+End Class
