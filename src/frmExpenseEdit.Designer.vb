@@ -138,14 +138,14 @@ Partial Public Class frmExpenseEdit
         '
         Me.butDescription.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
         Me.butDescription.Location = New System.Drawing.Point(168, 125)
-        Me.butDescription.Size = New System.Drawing.Size(60, 21)
+        Me.butDescription.Size = New System.Drawing.Size(60, 24)
         Me.butDescription.Text = "Select..."
         '
         'butCancel
         '
         Me.butCancel.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
         Me.butCancel.Location = New System.Drawing.Point(132, 210)
-        Me.butCancel.Size = New System.Drawing.Size(75, 21)
+        Me.butCancel.Size = New System.Drawing.Size(75, 24)
         Me.butCancel.Text = "Cancel"
         '
         'lblCost
@@ -169,7 +169,7 @@ Partial Public Class frmExpenseEdit
         '
         Me.butOK.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
         Me.butOK.Location = New System.Drawing.Point(33, 210)
-        Me.butOK.Size = New System.Drawing.Size(75, 21)
+        Me.butOK.Size = New System.Drawing.Size(75, 24)
         Me.butOK.Text = "OK"
         '
         'frmExpenseEdit
@@ -185,6 +185,7 @@ Partial Public Class frmExpenseEdit
         Me.Controls.Add(Me.lblDatePicker)
         Me.Controls.Add(Me.txtCost)
         Me.Controls.Add(Me.lblDescription)
+        Me.ClientSize = New System.Drawing.Size(240, 293)
         Me.MaximizeBox = False
         Me.Menu = Me.mnuMain
         Me.MinimizeBox = False

@@ -110,6 +110,7 @@ Partial Class frmExpenseLog
 		'frmExpenseLog
 		Me.Controls.Add(Me.lblHeading)
 		Me.Controls.Add(Me.grdExpense)
+		Me.ClientSize = New System.Drawing.Size(240, 293)
 		Me.MaximizeBox = False
 		Me.Menu = Me.mnuMain
 		Me.MinimizeBox = False

@@ -127,6 +127,7 @@ Partial Class frmExpenseNotes
         Me.Controls.Add(Me.butRemove)
         Me.Controls.Add(Me.txtEntry)
         Me.Controls.Add(Me.butAdd)
+        Me.ClientSize = New System.Drawing.Size(240, 293)
         Me.MaximizeBox = False
         Me.Menu = Me.mnuMain
         Me.MinimizeBox = False

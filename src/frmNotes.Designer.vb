@@ -70,6 +70,7 @@ Partial Class frmNotes
         Me.Controls.Add(Me.butOK)
         Me.Controls.Add(Me.lblHeading)
         Me.Controls.Add(Me.txtNotes)
+        Me.ClientSize = New System.Drawing.Size(240, 293)
         Me.MaximizeBox = False
         Me.Menu = Me.mnuMain
         Me.MinimizeBox = False

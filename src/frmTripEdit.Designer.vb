@@ -118,7 +118,7 @@ Partial Class frmTripEdit
         '
         Me.butSelTo.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
         Me.butSelTo.Location = New System.Drawing.Point(171, 114)
-        Me.butSelTo.Size = New System.Drawing.Size(60, 21)
+        Me.butSelTo.Size = New System.Drawing.Size(60, 24)
         Me.butSelTo.Text = "Select..."
         '
         'lblDifference
@@ -254,21 +254,21 @@ Partial Class frmTripEdit
         '
         Me.butSelFrom.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
         Me.butSelFrom.Location = New System.Drawing.Point(171, 90)
-        Me.butSelFrom.Size = New System.Drawing.Size(60, 21)
+        Me.butSelFrom.Size = New System.Drawing.Size(60, 24)
         Me.butSelFrom.Text = "Select..."
         '
         'butCancel
         '
         Me.butCancel.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
         Me.butCancel.Location = New System.Drawing.Point(132, 237)
-        Me.butCancel.Size = New System.Drawing.Size(75, 21)
+        Me.butCancel.Size = New System.Drawing.Size(75, 24)
         Me.butCancel.Text = "Cancel"
         '
         'butOK
         '
         Me.butOK.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
         Me.butOK.Location = New System.Drawing.Point(33, 237)
-        Me.butOK.Size = New System.Drawing.Size(75, 21)
+        Me.butOK.Size = New System.Drawing.Size(75, 24)
         Me.butOK.Text = "OK"
         '
         'chkBusUse
@@ -301,6 +301,7 @@ Partial Class frmTripEdit
         Me.Controls.Add(Me.txtMileageStart)
         Me.Controls.Add(Me.lblNotes)
         Me.Controls.Add(Me.lblFrom)
+        Me.ClientSize = New System.Drawing.Size(240, 293)
         Me.MaximizeBox = False
         Me.Menu = Me.mnuMain
         Me.MinimizeBox = False
