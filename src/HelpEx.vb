@@ -6,7 +6,8 @@ Namespace Global
 
     ''' <summary>
     ''' Context help: each form sets its topic when activated, and F1 in any Trip Mate window shows
-    ''' the topic last set. The device path \Windows\TripMateHelp.htm is looked up beside the
+    ''' the topic last set, in the help viewer (under Mono, the program that
+    ''' MONO_HELP_VIEWER names). The device path \Windows\TripMateHelp.htm is looked up beside the
     ''' program.
     ''' </summary>
     Public Class HelpEx
@@ -35,7 +36,7 @@ Namespace Global
             If m.Msg = m_iWM_KEYDOWN AndAlso (m.WParam.ToInt32 And &HFFFF) = Keys.F1 Then
                 Dim iAnchor As Integer = m_cHelpUrl.IndexOf("#")
                 Dim cFile As String = Path.Combine(Application.StartupPath, Path.GetFileName(m_cHelpUrl.Substring(0, iAnchor).Replace("\", "/")))
-                Help.ShowHelp(m_frmMain, cFile, HelpNavigator.Topic, m_cHelpUrl.Substring(iAnchor + 1))
+                Help.ShowHelp(m_frmMain, New Uri(cFile).AbsoluteUri & m_cHelpUrl.Substring(iAnchor))
                 Return True
             End If
             Return False

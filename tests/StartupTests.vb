@@ -91,4 +91,20 @@ Public Class StartupTests
         Assert.Equal("Car", g_cVehicleName)
     End Sub
 
+    <Fact>
+    Public Sub F1ShowsTheHelpTopicOfTheActiveForm()
+        Dim cLog As String = TempPath("viewer.log")
+        Dim cViewer As String = TempPath("viewer.sh")
+        File.WriteAllText(cViewer, "#!/bin/sh" & vbLf & "echo ""$@"" > " & cLog & vbLf)
+        Process.Start("chmod", "+x " & cViewer).WaitForExit()
+        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", cViewer)
+        SetDBFile(NewDatabase())
+        StartMain(Nothing)
+        Open(New frmTimer)
+        Dim filter As IMessageFilter = GetType(HelpEx).GetField("m_Filter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Assert.True(filter.PreFilterMessage(Message.Create(IntPtr.Zero, &H100, New IntPtr(Keys.F1), IntPtr.Zero)))
+        Assert.True(PumpUntil(Function() File.Exists(cLog) AndAlso File.ReadAllText(cLog) <> ""))
+        Assert.Equal(New Uri(Path.Combine(Application.StartupPath, "TripMateHelp.htm")).AbsoluteUri & "#Timer", File.ReadAllText(cLog).Trim)
+    End Sub
+
 End Class
