@@ -2,8 +2,6 @@ Option Compare Text
 Option Explicit On
 
 Imports System.Data.SqlServerCe
-Imports System.IO
-Imports System.Xml
 Imports OpenNETCF.Win32
 
 ''' <summary>

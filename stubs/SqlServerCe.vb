@@ -46,7 +46,6 @@ Namespace System.Data.SqlServerCe
     End Module
 
     Public Class SqlCeConnection
-        Implements IDisposable
 
         Friend ReadOnly Inner As New SqliteConnection()
         Private m_cConnectionString As String = ""
@@ -78,10 +77,6 @@ Namespace System.Data.SqlServerCe
 
         Public Sub Close()
             Inner.Close()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Inner.Dispose()
         End Sub
     End Class
 
