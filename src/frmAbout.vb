@@ -130,18 +130,18 @@ Public Class frmAbout
             sVersion = "None"
         End If
         sz = g.MeasureString(sVersion, fr)
-        ' A name wider than the form less the left margin is split at the last backslash found
-        ' searching back from about the middle plus five characters.
+        ' A name wider than the form less the left margin is split at the last directory separator
+        ' found searching back from about the middle plus five characters.
         If sz.Width > (Me.Width - 9) Then
-            vFNPos = InStrRev(sVersion, "\", CType(sVersion.Length / 2 + 5, Integer))
+            vFNPos = InStrRev(sVersion, Path.DirectorySeparatorChar, CType(sVersion.Length / 2 + 5, Integer))
             If vFNPos > 0 Then
-                ' The path keeps its backslash and gains "...". The name goes on a second line
+                ' The path keeps its separator and gains "...". The name goes on a second line
                 ' indented to 18.
                 cPath = sVersion.Substring(0, CType(vFNPos, Integer)) & "..."
                 cFName = sVersion.Substring(CType(vFNPos, Integer), CType(CType(sVersion.Length, Object) - vFNPos, Integer))
             End If
         End If
-        ' cFName stays empty when the name fits or holds no backslash, and then a single line is
+        ' cFName stays empty when the name fits or holds no separator, and then a single line is
         ' drawn.
         If cFName = "" Then
             g.DrawString(sVersion, fr, myBrush, 9, 264)

@@ -85,6 +85,12 @@ Partial Public Class frmExpenseEdit
         SetHelp("\Windows\TripMateHelp.htm#ExpenseEdit")
     End Sub
 
+    Private Sub frmExpenseEdit_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+        ' Under Mono a form hidden just after a message box can be shown again without Activated,
+        ' so showing the form does the work of Activated as well.
+        If Me.Visible Then frmExpenseEdit_Activated(sender, e)
+    End Sub
+
     Private Sub frmExpenseEdit_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         Dim penBlack As Pen
 

@@ -31,6 +31,16 @@ Public Class frmImport
         HelpEx.SetHelp("\Windows\TripMateHelp.htm#Import")
     End Sub
 
+    Private Sub frmImport_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+        ' Each showing starts with no file names. Under Mono a form hidden just after a message box
+        ' can be shown again without Activated, so showing the form does that work as well.
+        If Me.Visible Then
+            txtFile.Text = ""
+            txtDBFile.Text = ""
+            frmImport_Activated(sender, e)
+        End If
+    End Sub
+
     Private Sub frmImport_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         Dim penBlack As New Pen(Color.Black)
         With lblHeading

@@ -487,10 +487,13 @@ Public Class frmMain
                         txtProdKey.Visible = True
                         butRegister.Visible = True
                         ' Later is shown only while trial days remain. Otherwise Activate is
-                        ' centered on its own.
-                        butRegLater.Visible = butRegLater.Enabled
-                        If Not butRegLater.Enabled Then
-                            butRegister.Left = CInt((Me.Width - butRegister.Width) / 2)
+                        ' centered on its own. While a message box is up the form is disabled and
+                        ' its buttons read as disabled too, so the layout is left as it stands.
+                        If Me.Enabled Then
+                            butRegLater.Visible = butRegLater.Enabled
+                            If Not butRegLater.Enabled Then
+                                butRegister.Left = CInt((Me.Width - butRegister.Width) / 2)
+                            End If
                         End If
                         Dim textFont As Font = New Font("Microsoft Sans Serif", 10, FontStyle.Regular)
                         cText = "If you purchased Trip Mate from a"
@@ -1094,10 +1097,12 @@ Public Class frmMain
     End Sub
 
     Private Sub butRegLater_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butRegLater.Click
+        ' The state changes first: hiding the focused button can repaint at once, and Paint shows
+        ' the register controls again while the state is still REGISTER.
+        g_iScreenState = SCREEN_STATE_NORMAL
         txtProdKey.Visible = False
         butRegLater.Visible = False
         butRegister.Visible = False
-        g_iScreenState = SCREEN_STATE_NORMAL
         Me.Invalidate()
     End Sub
 

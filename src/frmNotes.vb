@@ -84,6 +84,12 @@ Public Class frmNotes
 
     End Sub
 
+    Private Sub frmNotes_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+        ' Under Mono a form hidden just after a message box can be shown again without Activated,
+        ' so showing the form does the work of Activated as well.
+        If Me.Visible Then frmNotes_Activated(sender, e)
+    End Sub
+
     Private Sub butOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butOK.Click
         SaveData()
     End Sub

@@ -173,6 +173,17 @@ Public Class frmTripEdit
 
     ' ********************************************************************************************
     '
+    ' Sub:          frmTripEdit_VisibleChanged
+    ' Purpose:      Under Mono a form hidden just after a message box can be shown again without
+    '               Activated, so showing the form does the work of Activated as well.
+    '
+    ' ********************************************************************************************
+    Private Sub frmTripEdit_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.VisibleChanged
+        If Me.Visible Then frmTripEdit_Activated(sender, e)
+    End Sub
+
+    ' ********************************************************************************************
+    '
     ' Sub:          frmTripEdit_Paint
     ' Purpose:      Puts a line under a control to give the illusion of a heading.
     ' Arguments:    Standard Vb paint event

@@ -19,6 +19,9 @@ Public Class frmTripTotals
     End Sub
     Private Sub frmTripTotals_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         HelpEx.SetHelp("\Windows\TripMateHelp.htm#TripTotals")
+        ' Paint draws only across the whole width, so the table is drawn again whole when the form
+        ' comes back to the front.
+        Invalidate()
     End Sub
 
     Private Sub frmTripTotals_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
