@@ -80,6 +80,8 @@ Public Class frmExpenseLog
                 ' The grid applies this style only when its MappingName matches the bound table's
                 ' name.
                 GridStyle.MappingName = "ExpenseLog"
+                ' Row headers are turned off in the table style too, where this host looks for them.
+                GridStyle.RowHeadersVisible = False
                 Dim grdColumn As DataGridTextBoxColumn
                 ' Date
                 grdColumn = New DataGridTextBoxColumn()
@@ -104,6 +106,7 @@ Public Class frmExpenseLog
                     .Font = fntGrid
                     .TableStyles.Add(GridStyle)
                     .RowHeadersVisible = False
+                    .ReadOnly = True
                 End With
                 bHandlers = True
             End If

@@ -114,6 +114,7 @@ Partial Class frmExpenseNotes
         '
         'butOK
         '
+        Me.butOK.Enabled = False
         Me.butOK.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
         Me.butOK.Location = New System.Drawing.Point(165, 51)
         Me.butOK.Size = New System.Drawing.Size(63, 24)

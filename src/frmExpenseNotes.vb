@@ -194,7 +194,7 @@ Public Class frmExpenseNotes
         End If
 
         ' If the text entry is blank completely, then disable the add button.
-        Dim bEnabled As Boolean = IIf(txtEntry.Text <> "", True, False)
+        Dim bEnabled As Boolean = IIf(txtEntry.Text.Trim() <> "", True, False)
         butAdd.Enabled = bEnabled
 
         ' OK follows the same rule, so a blank note cannot be sent back to the expense.

@@ -58,6 +58,7 @@ Partial Class frmTripLocations
         Me.txtEntry.Location = New System.Drawing.Point(12, 25)
         Me.txtEntry.Size = New System.Drawing.Size(216, 21)
         Me.butAdd.Text = "Add"
+        Me.butAdd.Enabled = False
         Me.butAdd.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
         Me.butAdd.Location = New System.Drawing.Point(12, 51)
         Me.butAdd.Size = New System.Drawing.Size(63, 24)
@@ -67,6 +68,7 @@ Partial Class frmTripLocations
         Me.butRemove.Location = New System.Drawing.Point(89, 51)
         Me.butRemove.Size = New System.Drawing.Size(63, 24)
         Me.butOK.Text = "OK"
+        Me.butOK.Enabled = False
         Me.butOK.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular)
         Me.butOK.Location = New System.Drawing.Point(165, 51)
         Me.butOK.Size = New System.Drawing.Size(63, 24)

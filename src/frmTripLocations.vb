@@ -113,7 +113,7 @@ Public Class frmTripLocations
 
     Private Sub txtEntry_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtEntry.TextChanged
         If m_bSuppress = False Then SelectListItem()
-        butAdd.Enabled = txtEntry.Text <> ""
+        butAdd.Enabled = txtEntry.Text.Trim() <> ""
         butOK.Enabled = butAdd.Enabled
     End Sub
 

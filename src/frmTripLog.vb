@@ -53,6 +53,8 @@ Public Class frmTripLog
             If bHandlers = False Then
                 Dim GridStyle As New DataGridTableStyle
                 GridStyle.MappingName = "TripLog"
+                ' Row headers are turned off in the table style too, where this host looks for them.
+                GridStyle.RowHeadersVisible = False
                 Dim acColumns(,) As Object = {{"Date", "Date", 72}, {"LocationFrom", "From", 72}, {"LocationTo", "To", 72}}
                 For i As Integer = 0 To 2
                     Dim grdColumn As New DataGridTextBoxColumn()
@@ -65,6 +67,7 @@ Public Class frmTripLog
                     .Font = New Drawing.Font("Microsoft Sans Serif", 7, FontStyle.Regular)
                     .TableStyles.Add(GridStyle)
                     .RowHeadersVisible = False
+                    .ReadOnly = True
                 End With
                 bHandlers = True
             End If

@@ -44,6 +44,23 @@ Public Class CalculatorTests
     End Sub
 
     <Fact>
+    Public Sub LabelsOfLitersKilometersAndFuelPer100ShowWhole()
+        NewDatabase()
+        g_iFuelUnits = 2
+        g_iDistanceUnits = 2
+        g_iPerformanceUnits = 2
+        Dim frmFillUp As frmEconomy = Open(New frmEconomy)
+        Dim frmFuelEstimate As frmEstimate = Open(New frmEstimate)
+        Dim frmUnits As frmPreferences = Open(New frmPreferences)
+        For Each ctl As Control In {frmFillUp.lblDistance, frmFuelEstimate.lblEconomy, frmUnits.cboPerformance}
+            ' A list box's text also leaves room for its arrow.
+            Dim iArrow As Integer = If(TypeOf ctl Is ComboBox, SystemInformation.VerticalScrollBarWidth, 0)
+            Assert.True(TextRenderer.MeasureText(ctl.Text, ctl.Font).Width + iArrow <= ctl.Width, ctl.Text)
+            Assert.True(ctl.Right <= 240)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub EteEtaGivesTimeEnRouteAndArrival()
         NewDatabase()
         Dim frm As frmETEETA = Open(New frmETEETA)

@@ -16,6 +16,9 @@ Public Class ExpenseTests
         EditExpense("", "40")
         g_frmExpenseEdit.butDescription.PerformClick()
         Open(g_frmExpenseNotes)
+        Assert.False(g_frmExpenseNotes.butAdd.Enabled Or g_frmExpenseNotes.butOK.Enabled)
+        g_frmExpenseNotes.txtEntry.Text = "   "
+        Assert.False(g_frmExpenseNotes.butAdd.Enabled Or g_frmExpenseNotes.butOK.Enabled)
         g_frmExpenseNotes.txtEntry.Text = "Fuel"
         g_frmExpenseNotes.butAdd.PerformClick()
         g_frmExpenseNotes.butOK.PerformClick()
@@ -23,6 +26,10 @@ Public Class ExpenseTests
         g_frmExpenseEdit.butOK.PerformClick()
         Assert.Equal(1, g_dtExpense.Rows.Count)
         Assert.Equal("40.00", g_dtExpense.Rows(0)("FormatCost"))
+        ' Read-only, with every column inside the grid and no new row.
+        Assert.True(g_frmExpenseLog.grdExpense.GetCellBounds(0, 2).Right <= g_frmExpenseLog.grdExpense.ClientSize.Width)
+        g_frmExpenseLog.grdExpense.CurrentCell = New DataGridCell(1, 0)
+        Assert.Equal(0, g_frmExpenseLog.grdExpense.CurrentRowIndex)
 
         g_frmExpenseLog.mnuEdit_Edit.PerformClick()
         Open(g_frmExpenseEdit)
@@ -56,6 +63,7 @@ Public Class ExpenseTests
         g_frmExpenseLog = Open(New frmExpenseLog)
         g_frmExpenseLog.mnuEdit_Totals.PerformClick()
         Assert.True(Totals.Drawn(g_frmExpenseTotals))
+        Assert.True(Totals.RedrawnWhenActivated(g_frmExpenseTotals))
         g_frmExpenseTotals.Close()
         Assert.Null(g_frmExpenseTotals)
         g_frmExpenseLog.mnuEdit_Totals.PerformClick()

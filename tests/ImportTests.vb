@@ -47,6 +47,11 @@ Public Class ImportTests
         Assert.Equal(#12/15/2026 9:30:00 AM#, Scalar("SELECT Date FROM TripLog WHERE LocationTo='Shop'"))
         Assert.Equal(30.5D, Scalar("SELECT Cost FROM ExpenseLog"))
         Assert.Equal("Home", Scalar("SELECT Name FROM TripLocation"))
+        ' Shown again, without the Activated that this host may not raise, it starts blank.
+        g_frmImport.Show()
+        Pump()
+        Assert.Equal("", g_frmImport.txtFile.Text & g_frmImport.txtDBFile.Text)
+        Assert.False(g_frmImport.txtDBFile.Enabled)
     End Sub
 
     <Fact>

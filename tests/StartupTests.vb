@@ -63,9 +63,34 @@ Public Class StartupTests
         Pump()
         Assert.Equal(SCREEN_STATE_REGISTER, g_iScreenState)
         frm.txtProdKey.Text = "ABCDEF-GHJKLM-NPQRST-UVWXYZ"
+        Dim iLeft As Integer = frm.butRegister.Left
         Dim lstShown As List(Of String) = Answering(Sub() frm.butRegister.PerformClick())
         Assert.Equal({"Product Key is invalid."}, lstShown)
         Assert.Equal("", CStr(Registry.CurrentUser.OpenSubKey("Software\Obvomex\TripMate", False).GetValue("PRK", "")))
+        ' Both buttons stand where they stood, and Later leaves the plain screen.
+        Assert.True(frm.butRegLater.Visible)
+        Assert.Equal(iLeft, frm.butRegister.Left)
+        frm.butRegLater.Focus()
+        frm.butRegLater.PerformClick()
+        Pump()
+        Assert.False(frm.txtProdKey.Visible Or frm.butRegLater.Visible Or frm.butRegister.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub AboutWrapsALongDatabasePathAtTheDirectorySeparator()
+        NewDatabase()
+        g_cDB_FName = "/tmp/Vehicle-Records-2026/Family-Car-Trips.sdf"
+        Dim frm As frmAbout = Open(New frmAbout)
+        ' Painted on a wider canvas, nothing of the path may stand past the window's edge.
+        Dim bmp As New Drawing.Bitmap(600, frm.ClientSize.Height)
+        Dim g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp)
+        g.Clear(Drawing.Color.White)
+        Raise(frm, "OnPaint", New PaintEventArgs(g, New Drawing.Rectangle(0, 0, 600, frm.ClientSize.Height)))
+        For x As Integer = frm.Width To bmp.Width - 1
+            For y As Integer = 240 To bmp.Height - 1
+                Assert.True(bmp.GetPixel(x, y).R > 128)
+            Next
+        Next
     End Sub
 
     <Fact>

@@ -15,4 +15,16 @@ Public Module Totals
         Return False
     End Function
 
+    ''' <summary>Whether the screen, brought back to the front, repaints its whole width.</summary>
+    Public Function RedrawnWhenActivated(ByVal frm As Form) As Boolean
+        Pump(200)
+        Dim bWhole As Boolean = False
+        Dim handler As PaintEventHandler = Sub(s, e) bWhole = bWhole Or e.ClipRectangle.Width = frm.ClientSize.Width
+        AddHandler frm.Paint, handler
+        Raise(frm, "OnActivated", EventArgs.Empty)
+        Pump(200)
+        RemoveHandler frm.Paint, handler
+        Return bWhole
+    End Function
+
 End Module

@@ -54,7 +54,11 @@ Public Class TripTests
         g_frmTripEdit.Controls.OfType(Of DateTimePickerControl.DatePicker).First.Value = Now.AddDays(-7)
         g_frmTripEdit.butOK.PerformClick()
         Assert.Equal("Shop", g_dtTrip.Rows(1)("LocationTo"))
-        Assert.Equal(1, g_frmTripLog.grdTrip.CurrentRowIndex)
+        ' The log is read-only: it lists the rows with every column inside the grid, and no new row.
+        Dim rcCell As Drawing.Rectangle = g_frmTripLog.grdTrip.GetCellBounds(0, 2)
+        Assert.True(rcCell.Right <= g_frmTripLog.grdTrip.ClientSize.Width)
+        g_frmTripLog.grdTrip.CurrentCell = New DataGridCell(2, 0)
+        Assert.True(g_frmTripLog.grdTrip.CurrentRowIndex < 2)
 
         g_frmTripLog.grdTrip.CurrentCell = New DataGridCell(0, 0)
         Answering(Sub() g_frmTripLog.mnuEdit_Remove.PerformClick(), "OK")
@@ -71,6 +75,10 @@ Public Class TripTests
         g_frmTripEdit.butSelTo.PerformClick()
         Open(g_frmTripLocations)
         Assert.Equal("To Location", g_frmTripLocations.lblHeading.Text)
+        ' Add and OK stay off until a name other than spaces is typed.
+        Assert.False(g_frmTripLocations.butAdd.Enabled Or g_frmTripLocations.butOK.Enabled)
+        g_frmTripLocations.txtEntry.Text = "   "
+        Assert.False(g_frmTripLocations.butAdd.Enabled Or g_frmTripLocations.butOK.Enabled)
         g_frmTripLocations.txtEntry.Text = "Office"
         g_frmTripLocations.butAdd.PerformClick()
         g_frmTripLocations.txtEntry.Text = "OFFICE"
@@ -96,10 +104,37 @@ Public Class TripTests
         g_frmTripLog = Open(New frmTripLog)
         g_frmTripLog.mnuEdit_Totals.PerformClick()
         Assert.True(Totals.Drawn(g_frmTripTotals))
+        Assert.True(Totals.RedrawnWhenActivated(g_frmTripTotals))
         g_frmTripTotals.Close()
         Assert.Null(g_frmTripTotals)
         g_frmTripLog.mnuEdit_Totals.PerformClick()
         Assert.True(g_frmTripTotals.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub EditFormsClosedWithoutSaving_OpenAgainAsAtFirst()
+        NewDatabase()
+        UseVehicle("Car")
+        EditTrip(0, "Home", "Work", "40").txtNotes.Text = "discard me"
+        g_frmExpenseEdit = New frmExpenseEdit With {.ExpenseLogID = -1}
+        Open(g_frmExpenseEdit).txtNotes.Text = "discard me"
+        g_frmNotes = Open(New frmNotes)
+        g_frmNotes.txtNotes.Text = "discard me"
+        For Each frm As Form In {g_frmTripEdit, g_frmExpenseEdit, g_frmNotes}
+            Assert.Equal(1, Answering(Sub() frm.Close(), "No").Count)
+        Next
+        ' Shown again as their menus do it, without the Activated that this host may not raise.
+        g_frmTripEdit.LogID = 0
+        g_frmExpenseEdit.ExpenseLogID = -1
+        For Each frm As Form In {g_frmTripEdit, g_frmExpenseEdit, g_frmNotes}
+            frm.Show()
+            Pump()
+        Next
+        Assert.Equal("", g_frmTripEdit.txtNotes.Text)
+        Assert.Equal("", g_frmExpenseEdit.txtNotes.Text)
+        Assert.Equal("", g_frmNotes.txtNotes.Text)
+        Assert.False(g_frmNotes.butOK.Enabled)
+        Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM TripLog"))
     End Sub
 
     <Fact>
