@@ -126,6 +126,21 @@ Public Class frmExpenseLog
 
 	
     '   ----------------------------------------------------------------------
+    '   Under Mono a read-only grid bound to an empty table no longer moves its current row once
+    '   a row is added, so the grid lets go of its table before a row goes into it while empty;
+    '   the log binds it again (HighlightEntry, Activated).
+
+    Private WithEvents m_dtShown As DataTable
+
+    Private Sub grdExpense_DataSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdExpense.DataSourceChanged
+        m_dtShown = grdExpense.DataSource
+    End Sub
+
+    Private Sub m_dtShown_RowChanging(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanging
+        If e.Action = DataRowAction.Add And m_dtShown.Rows.Count = 0 Then grdExpense.DataSource = Nothing
+    End Sub
+
+    '   ----------------------------------------------------------------------
     '   Highlight current cell selection
 
     Private Sub grdExpense_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdExpense.CurrentCellChanged

@@ -82,6 +82,19 @@ Public Class frmTripLog
         Cursor.Current = crOriginalCursor
     End Sub
 
+    ' Under Mono a read-only grid bound to an empty table no longer moves its current row once a
+    ' row is added, so the grid lets go of its table before a row goes into it while empty; the
+    ' log binds it again (HighlightEntry, Activated).
+    Private WithEvents m_dtShown As DataTable
+
+    Private Sub grdTrip_DataSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdTrip.DataSourceChanged
+        m_dtShown = grdTrip.DataSource
+    End Sub
+
+    Private Sub m_dtShown_RowChanging(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanging
+        If e.Action = DataRowAction.Add And m_dtShown.Rows.Count = 0 Then grdTrip.DataSource = Nothing
+    End Sub
+
     Private Sub grdTrip_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdTrip.CurrentCellChanged
         grdTrip.Select(grdTrip.CurrentRowIndex)
     End Sub

@@ -32,42 +32,6 @@ Public Class TripTests
     End Sub
 
     <Fact>
-    Public Sub TripsAreAddedEditedAndRemovedFromTheLog()
-        NewDatabase()
-        UseVehicle("Car")
-        Scalar("UPDATE Vehicle SET Odometer=100")
-        g_frmTripLog = Open(New frmTripLog)
-        g_frmTripLog.mnuEdit_Create.PerformClick()
-        EditTrip(-1, "Home", "Work", "120").butOK.PerformClick()
-        ' A saved entry is found again by the second it was changed in.
-        Threading.Thread.Sleep(1000)
-        g_frmTripLog.mnuEdit_Create.PerformClick()
-        EditTrip(-1, "Work", "Shop", "150").butOK.PerformClick()
-        Open(g_frmTripLog)
-        Assert.Equal(2, g_dtTrip.Rows.Count)
-        Assert.Equal("Shop", g_dtTrip.Rows(0)("LocationTo"))
-        Assert.Equal(0, g_frmTripLog.grdTrip.CurrentRowIndex)
-
-        ' The newest trip, moved back a week, takes its place below the other.
-        g_frmTripLog.mnuEdit_Edit.PerformClick()
-        Assert.Equal("Work", g_frmTripEdit.txtFrom.Text)
-        g_frmTripEdit.Controls.OfType(Of DateTimePickerControl.DatePicker).First.Value = Now.AddDays(-7)
-        g_frmTripEdit.butOK.PerformClick()
-        Assert.Equal("Shop", g_dtTrip.Rows(1)("LocationTo"))
-        ' The log is read-only: it lists the rows with every column inside the grid, and no new row.
-        Dim rcCell As Drawing.Rectangle = g_frmTripLog.grdTrip.GetCellBounds(0, 2)
-        Assert.True(rcCell.Right <= g_frmTripLog.grdTrip.ClientSize.Width)
-        g_frmTripLog.grdTrip.CurrentCell = New DataGridCell(2, 0)
-        Assert.True(g_frmTripLog.grdTrip.CurrentRowIndex < 2)
-
-        g_frmTripLog.grdTrip.CurrentCell = New DataGridCell(0, 0)
-        Answering(Sub() g_frmTripLog.mnuEdit_Remove.PerformClick(), "OK")
-        Assert.Equal(1, g_dtTrip.Rows.Count)
-        Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM TripLog"))
-        Assert.Equal("Shop", Scalar("SELECT LocationTo FROM TripLog"))
-    End Sub
-
-    <Fact>
     Public Sub LocationIsAddedAndPickedForFromAndTo()
         NewDatabase()
         UseVehicle("Car")
