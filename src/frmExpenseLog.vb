@@ -126,9 +126,9 @@ Public Class frmExpenseLog
 
 	
     '   ----------------------------------------------------------------------
-    '   Under Mono a read-only grid bound to an empty table no longer moves its current row once
-    '   a row is added, so the grid lets go of its table before a row goes into it while empty;
-    '   the log binds it again (HighlightEntry, Activated).
+    '   Under Mono a read-only grid whose table gains or loses a row can fail to follow it, and
+    '   from then on it no longer moves its current row, so the grid lets go of its table before
+    '   a row goes in or out; the log binds it again (HighlightEntry, Activated, Remove).
 
     Private WithEvents m_dtShown As DataTable
 
@@ -136,8 +136,14 @@ Public Class frmExpenseLog
         m_dtShown = grdExpense.DataSource
     End Sub
 
-    Private Sub m_dtShown_RowChanging(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanging
-        If e.Action = DataRowAction.Add And m_dtShown.Rows.Count = 0 Then grdExpense.DataSource = Nothing
+    Private Sub m_dtShown_RowChanging(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanging, m_dtShown.RowDeleting
+        If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Delete Then
+            ' The grid keeps its selected rows through a new binding, so they are cleared first.
+            For i As Integer = 0 To m_dtShown.Rows.Count - 1
+                grdExpense.UnSelect(i)
+            Next
+            grdExpense.DataSource = Nothing
+        End If
     End Sub
 
     '   ----------------------------------------------------------------------
@@ -204,6 +210,7 @@ Public Class frmExpenseLog
                     End If
                     g_dtExpense.Rows.RemoveAt(iRow)
                     g_dtExpense.AcceptChanges()
+                    grdExpense.DataSource = g_dtExpense
                     If g_dtExpense.Rows.Count > 0 Then
                         ' Keeps the selection in range after deleting the last row, e.g. deleting
                         ' row 4 of 5 leaves 4 rows and selects row 3.

@@ -82,17 +82,23 @@ Public Class frmTripLog
         Cursor.Current = crOriginalCursor
     End Sub
 
-    ' Under Mono a read-only grid bound to an empty table no longer moves its current row once a
-    ' row is added, so the grid lets go of its table before a row goes into it while empty; the
-    ' log binds it again (HighlightEntry, Activated).
+    ' Under Mono a read-only grid whose table gains or loses a row can fail to follow it, and from
+    ' then on it no longer moves its current row, so the grid lets go of its table before a row
+    ' goes in or out; the log binds it again (HighlightEntry, Activated, Remove).
     Private WithEvents m_dtShown As DataTable
 
     Private Sub grdTrip_DataSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdTrip.DataSourceChanged
         m_dtShown = grdTrip.DataSource
     End Sub
 
-    Private Sub m_dtShown_RowChanging(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanging
-        If e.Action = DataRowAction.Add And m_dtShown.Rows.Count = 0 Then grdTrip.DataSource = Nothing
+    Private Sub m_dtShown_RowChanging(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanging, m_dtShown.RowDeleting
+        If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Delete Then
+            ' The grid keeps its selected rows through a new binding, so they are cleared first.
+            For i As Integer = 0 To m_dtShown.Rows.Count - 1
+                grdTrip.UnSelect(i)
+            Next
+            grdTrip.DataSource = Nothing
+        End If
     End Sub
 
     Private Sub grdTrip_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdTrip.CurrentCellChanged
@@ -143,6 +149,7 @@ Public Class frmTripLog
                     End If
                     g_dtTrip.Rows.RemoveAt(iRow)
                     g_dtTrip.AcceptChanges()
+                    grdTrip.DataSource = g_dtTrip
                     If g_dtTrip.Rows.Count > 0 Then
                         If iRow >= g_dtTrip.Rows.Count Then iRow = g_dtTrip.Rows.Count - 1
                         grdTrip.CurrentCell = New DataGridCell(iRow, 0)

@@ -46,9 +46,9 @@ Public Class LogTests
         Answering(Sub() g_frmTripLog.mnuEdit_Remove.PerformClick(), "OK")
         Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM TripLog WHERE LocationTo='Shop'"))
         Assert.Equal({"Work", "Gym"}, g_dtTrip.Rows.Cast(Of DataRow).Select(Function(dr) dr("LocationTo")))
-        ClickRow(g_frmTripLog.grdTrip, 1)
+        ClickRow(g_frmTripLog.grdTrip, 0)
         g_frmTripLog.mnuEdit_Edit.PerformClick()
-        Assert.Equal("Gym", g_frmTripEdit.txtTo.Text)
+        Assert.Equal("Work", g_frmTripEdit.txtTo.Text)
     End Sub
 
     <Fact>
@@ -72,9 +72,9 @@ Public Class LogTests
         Answering(Sub() g_frmExpenseLog.mnuEdit_Remove.PerformClick(), "OK")
         Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM ExpenseLog WHERE Notes='Wash'"))
         Assert.Equal({"Fuel", "Tolls"}, g_dtExpense.Rows.Cast(Of DataRow).Select(Function(dr) dr("Notes")))
-        ClickRow(g_frmExpenseLog.grdExpense, 1)
+        ClickRow(g_frmExpenseLog.grdExpense, 0)
         g_frmExpenseLog.mnuEdit_Edit.PerformClick()
-        Assert.Equal("Tolls", g_frmExpenseEdit.txtNotes.Text)
+        Assert.Equal("Fuel", g_frmExpenseEdit.txtNotes.Text)
     End Sub
 
 End Class
