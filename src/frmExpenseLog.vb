@@ -127,13 +127,13 @@ Public Class frmExpenseLog
 	
     '   ----------------------------------------------------------------------
     '   Under Mono a read-only grid whose table gains or loses a row can fail to follow it, and
-    '   from then on it no longer moves its current row, so the grid lets go of its table before
-    '   a row goes in or out; the log binds it again (HighlightEntry, Activated, Remove).
+    '   from then on it no longer moves its current row, so the grid lets go of its table while a
+    '   row goes in or out, and takes it back after.
 
     Private WithEvents m_dtShown As DataTable
 
     Private Sub grdExpense_DataSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdExpense.DataSourceChanged
-        m_dtShown = grdExpense.DataSource
+        If Not grdExpense.DataSource Is Nothing Then m_dtShown = grdExpense.DataSource
     End Sub
 
     Private Sub m_dtShown_RowChanging(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanging, m_dtShown.RowDeleting
@@ -144,6 +144,10 @@ Public Class frmExpenseLog
             Next
             grdExpense.DataSource = Nothing
         End If
+    End Sub
+
+    Private Sub m_dtShown_RowChanged(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanged, m_dtShown.RowDeleted
+        If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Delete Then grdExpense.DataSource = m_dtShown
     End Sub
 
     '   ----------------------------------------------------------------------
@@ -210,7 +214,6 @@ Public Class frmExpenseLog
                     End If
                     g_dtExpense.Rows.RemoveAt(iRow)
                     g_dtExpense.AcceptChanges()
-                    grdExpense.DataSource = g_dtExpense
                     If g_dtExpense.Rows.Count > 0 Then
                         ' Keeps the selection in range after deleting the last row, e.g. deleting
                         ' row 4 of 5 leaves 4 rows and selects row 3.

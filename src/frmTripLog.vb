@@ -83,12 +83,12 @@ Public Class frmTripLog
     End Sub
 
     ' Under Mono a read-only grid whose table gains or loses a row can fail to follow it, and from
-    ' then on it no longer moves its current row, so the grid lets go of its table before a row
-    ' goes in or out; the log binds it again (HighlightEntry, Activated, Remove).
+    ' then on it no longer moves its current row, so the grid lets go of its table while a row
+    ' goes in or out, and takes it back after.
     Private WithEvents m_dtShown As DataTable
 
     Private Sub grdTrip_DataSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdTrip.DataSourceChanged
-        m_dtShown = grdTrip.DataSource
+        If Not grdTrip.DataSource Is Nothing Then m_dtShown = grdTrip.DataSource
     End Sub
 
     Private Sub m_dtShown_RowChanging(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanging, m_dtShown.RowDeleting
@@ -99,6 +99,10 @@ Public Class frmTripLog
             Next
             grdTrip.DataSource = Nothing
         End If
+    End Sub
+
+    Private Sub m_dtShown_RowChanged(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanged, m_dtShown.RowDeleted
+        If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Delete Then grdTrip.DataSource = m_dtShown
     End Sub
 
     Private Sub grdTrip_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdTrip.CurrentCellChanged
@@ -149,7 +153,6 @@ Public Class frmTripLog
                     End If
                     g_dtTrip.Rows.RemoveAt(iRow)
                     g_dtTrip.AcceptChanges()
-                    grdTrip.DataSource = g_dtTrip
                     If g_dtTrip.Rows.Count > 0 Then
                         If iRow >= g_dtTrip.Rows.Count Then iRow = g_dtTrip.Rows.Count - 1
                         grdTrip.CurrentCell = New DataGridCell(iRow, 0)
