@@ -269,6 +269,15 @@ Public Class frmExpenseLog
     End Property
 
     '   ----------------------------------------------------------------------
+    '   Under Mono the read-only grid still drops its selected rows from the list on Delete, and
+    '   the keys that move its current cell fail while it shows no rows, so those keys stop here.
+
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+        If grdExpense.ContainsFocus And (keyData = Keys.Delete Or (grdExpense.VisibleRowCount = 0 And (keyData And Keys.Alt) = 0)) Then Return True
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
+
+    '   ----------------------------------------------------------------------
     '   Close form
 
     Private Sub frmExpenseLog_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing

@@ -186,6 +186,13 @@ Public Class frmTripLog
         End Set
     End Property
 
+    ' Under Mono the read-only grid still drops its selected rows from the list on Delete, and the
+    ' keys that move its current cell fail while it shows no rows, so those keys stop here.
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+        If grdTrip.ContainsFocus And (keyData = Keys.Delete Or (grdTrip.VisibleRowCount = 0 And (keyData And Keys.Alt) = 0)) Then Return True
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
+
     Private Sub frmTripLog_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         e.Cancel = True
         inpSIP.Enabled = False

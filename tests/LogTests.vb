@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Both logs opened empty and filled through their edit forms: the row the user clicks is the
-''' one that Edit Selected Entry opens and Remove Selected Entry removes.
+''' one that Edit Selected Entry opens and Remove Selected Entry removes; keys change nothing.
 ''' </summary>
 Public Class LogTests
 
@@ -8,6 +8,12 @@ Public Class LogTests
         Dim rcCell As Drawing.Rectangle = grd.GetCellBounds(iRow, 0)
         Raise(grd, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, rcCell.X + 2, rcCell.Y + 2, 0))
         Raise(grd, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, rcCell.X + 2, rcCell.Y + 2, 0))
+    End Sub
+
+    ''' <summary>Presses a key in the grid, as the keyboard does.</summary>
+    Private Shared Sub Press(ByVal grd As DataGrid, ByVal kKey As Keys)
+        grd.Focus()
+        grd.PreProcessMessage(Message.Create(grd.Handle, &H100, New IntPtr(kKey), IntPtr.Zero))
     End Sub
 
     ''' <summary>Dates the open edit form's entry some days back and saves it with its OK button.</summary>
@@ -75,6 +81,23 @@ Public Class LogTests
         ClickRow(g_frmExpenseLog.grdExpense, 0)
         g_frmExpenseLog.mnuEdit_Edit.PerformClick()
         Assert.Equal("Fuel", g_frmExpenseEdit.txtNotes.Text)
+    End Sub
+
+    <Fact>
+    Public Sub KeysTypedInEitherLog_ChangeNothing()
+        NewDatabase()
+        UseVehicle("Car")
+        For Each bFilled As Boolean In {False, True}
+            If bFilled Then
+                Scalar("INSERT INTO TripLog (VehicleID,Date,LocationFrom,LocationTo,BusinessUse,Start,Finish) VALUES (" & g_iVehicleID & ",'12/1/2026','Home','Work',0,10,20)")
+                Scalar("INSERT INTO ExpenseLog (VehicleID,Date,Notes,Cost) VALUES (" & g_iVehicleID & ",'12/1/2026','Fuel',5)")
+            End If
+            For Each grd As DataGrid In {Open(New frmTripLog).grdTrip, Open(New frmExpenseLog).grdExpense}
+                Press(grd, Keys.Escape)
+                Press(grd, Keys.Delete)
+                Assert.Equal(If(bFilled, 1, 0), grd.VisibleRowCount)
+            Next
+        Next
     End Sub
 
 End Class
