@@ -125,6 +125,8 @@ Public Class frmAbout
                 ' InStrRev is 1-based, so this keeps the text before the last dot. For example,
                 ' "\Data\Trips.db" gives "\Data\Trips".
                 sVersion = g_cDB_FName.Substring(0, iFNPos - 1)
+            Else
+                sVersion = g_cDB_FName
             End If
         Else
             sVersion = "None"

@@ -98,6 +98,7 @@ Partial Public Class frmExpenseEdit
         With lblHeading
             e.Graphics.DrawLine(penBlack, .Left, .Top + .Height, .Left + .Width, .Top + .Height)
         End With
+        penBlack.Dispose()
     End Sub
 
     Private Sub mnuCut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuEdit_Cut.Click
@@ -229,13 +230,17 @@ Partial Public Class frmExpenseEdit
                 strDateChanged = Now.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo)
                 sqlData = New SqlCeCommand
                 If Not blnNewEntry Then
-                    sqlData = New SqlCeCommand("UPDATE ExpenseLog SET VehicleID=" & g_iVehicleID & ",Date='" & dateEntry.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo) & "',Notes='" & CorrectSQL(txtNotes.Text.Trim) & "',Cost=" & cost & ",DateChanged='" & strDateChanged & "' WHERE ExpenseLogID=" & m_iExpenseLogID, g_sqlConn)
+                    sqlData = New SqlCeCommand("UPDATE ExpenseLog SET VehicleID=" & g_iVehicleID & ",Date='" & dateEntry.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo) & "',Notes='" & CorrectSQL(txtNotes.Text.Trim) & "',Cost=@Cost,DateChanged='" & strDateChanged & "' WHERE ExpenseLogID=" & m_iExpenseLogID, g_sqlConn)
+                    ' The cost goes in as a parameter, so the device's decimal separator stays out
+                    ' of the SQL.
+                    sqlData.Parameters.Add(New SqlCeParameter("@Cost", CDec(cost)))
                     iResult = sqlData.ExecuteNonQuery()
                     If iResult <> 1 Then
                         Err.Raise(100, , "Internal error: Expense Log entry could not be saved.")
                     End If
                 Else
-                    sqlData = New SqlCeCommand("INSERT INTO ExpenseLog (VehicleID,Date,Notes,Cost,DateChanged) VALUES (" & g_iVehicleID & ",'" & dateEntry.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo) & "','" & CorrectSQL(txtNotes.Text.Trim) & "'," & cost & ",'" & strDateChanged & "')", g_sqlConn)
+                    sqlData = New SqlCeCommand("INSERT INTO ExpenseLog (VehicleID,Date,Notes,Cost,DateChanged) VALUES (" & g_iVehicleID & ",'" & dateEntry.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo) & "','" & CorrectSQL(txtNotes.Text.Trim) & "',@Cost,'" & strDateChanged & "')", g_sqlConn)
+                    sqlData.Parameters.Add(New SqlCeParameter("@Cost", CDec(cost)))
                     iResult = sqlData.ExecuteNonQuery()
                     If iResult <> 1 Then
                         Err.Raise(100, , "Internal error: Expense Log entry could not be saved.")
@@ -270,15 +275,17 @@ Partial Public Class frmExpenseEdit
                         blnNewEntry = True
                     Else
                         'Date did not change, but other data might have.
+                        ' The row keeps its place, so that place is highlighted at the end.
+                        i = g_dtExpense.Rows.IndexOf(drExpense)
                         bChanged = False
-                        If drExpense.Item("Notes") <> txtNotes.Text.Trim Then
+                        ' Compared exactly, so a change of case alone reaches the list too.
+                        If String.CompareOrdinal(drExpense.Item("Notes"), txtNotes.Text.Trim) <> 0 Then
                             drExpense.Item("Notes") = txtNotes.Text.Trim
                             bChanged = True
                         End If
-                        ' The displayed cost is compared as text, so only a change in the typed
-                        ' text counts as a change.
-                        If drExpense.Item("FormatCost") <> txtCost.Text.Trim Then
-                            drExpense.Item("FormatCost") = txtCost.Text.Trim
+                        ' The displayed cost is compared as the list formats it.
+                        If drExpense.Item("FormatCost") <> Format(cost, "#,##0.00") Then
+                            drExpense.Item("FormatCost") = Format(cost, "#,##0.00")
                             bChanged = True
                         End If
                         If bChanged Then
@@ -331,7 +338,7 @@ Partial Public Class frmExpenseEdit
             CloseDatabase()
             If strError = "" Then
                 If blnNewLogEntry Then
-                    ' i is the list position found by the search above.
+                    ' i is the list position found by the search above, or the edited row's own.
                     g_frmExpenseLog.HighlightEntry = i
                 Else
                     g_bExpenseLogChange = True

@@ -309,9 +309,9 @@ Public Class frmExpenseNotes
 
                 ' Remove from DB
                 cmdDB = New SqlServerCe.SqlCeCommand("DELETE FROM ExpenseNotes WHERE Name=@Name", g_sqlConn)
-                ' Deletes by the untrimmed box text. If no row matches, the raise below skips the
-                ' refill and leaves the text in place.
-                cmdDB.Parameters.Add(New SqlServerCe.SqlCeParameter("@Name", txtEntry.Text))
+                ' Deletes the highlighted note, which Remove is enabled for; the typed text may
+                ' only be near it. If no row matches, the raise below skips the refill.
+                cmdDB.Parameters.Add(New SqlServerCe.SqlCeParameter("@Name", lstNotes.SelectedItem))
                 iRows = cmdDB.ExecuteNonQuery()
                 If iRows <> 1 Then
                     Err.Raise(100, , "Internal error: Entry could not be removed.")

@@ -107,10 +107,12 @@ Public Class frmExpenseTotals
                     cmd = New SqlCeCommand(sWhereString & "Date>='" & sDate1 & "' AND Date<'" & sDate2 & "' AND Notes='Fuel'", g_sqlConn)
                     ' Sum returns DBNull when no rows match, so the cost stays 0 for that month.
                     If IsDBNull(cmd.ExecuteScalar) = False Then fFuelCost = CSng(cmd.ExecuteScalar)
+                    cmd.Dispose()
                     ' Rows whose Notes is NULL match neither the 'Fuel' nor the <>'Fuel' test and
                     ' are counted in neither column.
                     cmd = New SqlCeCommand(sWhereString & "Date>='" & sDate1 & "' AND Date<'" & sDate2 & "' AND Notes<>'Fuel'", g_sqlConn)
                     If IsDBNull(cmd.ExecuteScalar) = False Then fOtherCost = CSng(cmd.ExecuteScalar)
+                    cmd.Dispose()
 
                     'Write row
                     sString = Format(dDate, "MMM yyyy")
@@ -157,7 +159,10 @@ Public Class frmExpenseTotals
                 sString = Format(fTotalOtherCost, "$#,##0.00")
                 size = .MeasureString(sString, font)
                 .DrawString(sString, font, bBlack, lColThreeX + lColTwoW - size.Width, y)
+                font.Dispose()
+                bBlack.Dispose()
             End With
+            cBlack.Dispose()
 
         Catch ex As SqlCeException
             MessageBox.Show(ex.Message, "Trip Mate")

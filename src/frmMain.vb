@@ -738,6 +738,8 @@ Public Class frmMain
             ' border.
             Dim g As Graphics = Me.CreateGraphics()
             g.DrawRectangle(PEN_BORDER, rc)
+            g.Dispose()
+            PEN_BORDER.Dispose()
             m_bBorderShowing = True
         Else
             'Erase the border around the icon (just invalidate and paint will draw the icon properly)
@@ -1024,9 +1026,12 @@ Public Class frmMain
 
                     Dim fileStream As New FileStream(cExportName, FileMode.Create)
                     Dim xmlWriter As New XmlTextWriter(fileStream, Encoding.Unicode)
-                    ds.WriteXml(xmlWriter, XmlWriteMode.IgnoreSchema)
-                    ' Closing the writer also closes the file stream.
-                    xmlWriter.Close()
+                    Try
+                        ds.WriteXml(xmlWriter, XmlWriteMode.IgnoreSchema)
+                    Finally
+                        ' Closing the writer also closes the file stream, also when writing fails.
+                        xmlWriter.Close()
+                    End Try
                     MessageBox.Show("Data exported successfully.", "Trip Mate")
                 End If
             Catch ex As SqlCeException

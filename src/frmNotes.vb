@@ -30,8 +30,10 @@ Public Class frmNotes
         mnuName.Text = "   < " & modCommon.g_cVehicleName & " >"
 
         ' Activated fires on every activation, including after a message box. Reload only after a
-        ' hide has cleared the flag, so edits in progress are kept.
+        ' hide has cleared the flag, so edits in progress are kept, and a failed load is shown
+        ' once and not again on the activation that closing its message box brings.
         If m_bValuesLoaded = False Then
+            m_bValuesLoaded = True
             'Open database
             If modCommon.OpenDatabase Then
 
@@ -42,8 +44,7 @@ Public Class frmNotes
                     rdr = sqlcmd.ExecuteReader
 
                     If Not rdr.Read Then
-                        ' Caught by the general handler below. The flag stays False, so the next
-                        ' activation tries loading again.
+                        ' Caught by the general handler below. The next show tries loading again.
                         Err.Raise(100, , "Internal error: Vehicle information not found.")
                     End If
 
@@ -62,7 +63,6 @@ Public Class frmNotes
                     ' Setting txtNotes.Text above fires TextChanged, which enables OK, so it must
                     ' be disabled again after loading.
                     butOK.Enabled = False
-                    m_bValuesLoaded = True
                     ' Cleared on load and set only after a save, so it reports whether notes were
                     ' saved since the last load.
                     modCommon.g_bNotesChanged = False
@@ -188,10 +188,10 @@ Public Class frmNotes
 
                 modCommon.g_bNotesChanged = True
 
-            End If
+                'Raise flag for success
+                b_Return = True
 
-            'Raise flag for success
-            b_Return = True
+            End If
 
         Catch sqlexc As SqlCeException
             sErr = sqlexc.Message
@@ -201,11 +201,11 @@ Public Class frmNotes
             'Close database
             modCommon.CloseDatabase()
 
-            ' On error the form stays open and SaveData returns False; otherwise it hides and the
-            ' next show reloads.
+            ' On error, or when the database cannot be opened, the form stays open and SaveData
+            ' returns False; otherwise it hides and the next show reloads.
             If sErr <> "" Then
                 MessageBox.Show(sErr, "Trip Mate")
-            Else
+            ElseIf b_Return Then
                 'Reset variable indicating data has been loaded
                 m_bValuesLoaded = False
                 Me.Hide()

@@ -197,6 +197,7 @@ Public Class frmTripEdit
             ' The line is drawn along the bottom edge of the heading label.
             e.Graphics.DrawLine(myPen, .Left, .Top + .Height, .Left + .Width, .Top + .Height)
         End With
+        myPen.Dispose()
     End Sub
 
 #Region " Context Menu Events "
@@ -418,22 +419,24 @@ Public Class frmTripEdit
                 ' Build SQL as required
                 cndSql = New SqlCeCommand
                 If Not bFirstEntry Then     ' Update existing entry
-                    ' Dates go into the SQL in the invariant format, so the text does not depend
-                    ' on the device's regional settings.
+                    ' Dates go into the SQL in the invariant format and the readings as parameters,
+                    ' so the text does not depend on the device's regional settings.
                     cndSql = New SqlCeCommand("UPDATE TripLog SET VehicleID=" & g_iVehicleID & _
                                             ",Date='" & dtDate.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo) & _
                                             "',LocationFrom=@LocationFrom" & _
                                             ",LocationTo=@LocationTo" & _
                                             ",Notes=@Notes" & _
                                             ",BusinessUse=" & CStr(IIf(chkBusUse.Checked, "1", "0")) & _
-                                            ",Start=" & CStr(fStart) & _
-                                            ",Finish=" & CStr(fFinish) & _
+                                            ",Start=@Start" & _
+                                            ",Finish=@Finish" & _
                                             ",DateChanged='" & cTimeStamp & "'" & _
                                             " WHERE TripLogID=" & m_iTripLogID, _
                                             g_sqlConn)
                     cndSql.Parameters.Add(New SqlCeParameter("@LocationFrom", txtFrom.Text.Trim))
                     cndSql.Parameters.Add(New SqlCeParameter("@LocationTo", txtTo.Text.Trim))
                     cndSql.Parameters.Add(New SqlCeParameter("@Notes", txtNotes.Text.Trim))
+                    cndSql.Parameters.Add(New SqlCeParameter("@Start", CDec(fStart)))
+                    cndSql.Parameters.Add(New SqlCeParameter("@Finish", CDec(fFinish)))
                     iRows = cndSql.ExecuteNonQuery()
                     ' Exactly one row must change. Anything else raises an error, the message is
                     ' shown, and the form stays open.
@@ -445,12 +448,14 @@ Public Class frmTripEdit
                                             ",@LocationTo" & _
                                             ",@Notes" & _
                                             "," & CStr(IIf(chkBusUse.Checked, "1", "0")) & _
-                                            "," & CStr(fStart) & _
-                                            "," & CStr(fFinish) & _
+                                            ",@Start" & _
+                                            ",@Finish" & _
                                             ",'" & cTimeStamp & "')", g_sqlConn)
                     cndSql.Parameters.Add(New SqlCeParameter("@LocationFrom", txtFrom.Text.Trim))
                     cndSql.Parameters.Add(New SqlCeParameter("@LocationTo", txtTo.Text.Trim))
                     cndSql.Parameters.Add(New SqlCeParameter("@Notes", txtNotes.Text.Trim))
+                    cndSql.Parameters.Add(New SqlCeParameter("@Start", CDec(fStart)))
+                    cndSql.Parameters.Add(New SqlCeParameter("@Finish", CDec(fFinish)))
                     iRows = cndSql.ExecuteNonQuery()
                     If iRows <> 1 Then Err.Raise(100, , "Internal error: Log entry could not be saved.")
 
@@ -470,9 +475,10 @@ Public Class frmTripEdit
                 ' The vehicle odometer only moves up. Editing an older trip with a lower finish
                 ' leaves it as it is, and a null odometer counts as 0.
                 If fFinish > fNewOdo Then
-                    cndSql = New SqlCeCommand("UPDATE Vehicle SET Odometer=" & CStr(fFinish) & _
+                    cndSql = New SqlCeCommand("UPDATE Vehicle SET Odometer=@Odometer" & _
                                             ",DateChanged='" & Now.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo) & "'" & _
                                             " WHERE VehicleID=" & g_iVehicleID, g_sqlConn)
+                    cndSql.Parameters.Add(New SqlCeParameter("@Odometer", CDec(fFinish)))
                     iRows = cndSql.ExecuteNonQuery()
                     If iRows <> 1 Then Err.Raise(100, , "Internal error: Odometer could not be saved.")
                 End If
@@ -505,12 +511,13 @@ Public Class frmTripEdit
                             'Update the values only
                             bRowChanged = False
                             ' Only these three cached fields are compared and copied. Other
-                            ' changed values reach the list only through the reinsert path.
-                            If dtrRowExisting("LocationFrom") <> txtFrom.Text.Trim Then
+                            ' changed values reach the list only through the reinsert path. The
+                            ' locations are compared exactly, so a change of case alone counts.
+                            If String.CompareOrdinal(dtrRowExisting("LocationFrom"), txtFrom.Text.Trim) <> 0 Then
                                 dtrRowExisting("LocationFrom") = txtFrom.Text.Trim
                                 bRowChanged = True
                             End If
-                            If dtrRowExisting("LocationTo") <> txtTo.Text.Trim Then
+                            If String.CompareOrdinal(dtrRowExisting("LocationTo"), txtTo.Text.Trim) <> 0 Then
                                 dtrRowExisting("LocationTo") = txtTo.Text.Trim
                                 bRowChanged = True
                             End If

@@ -157,7 +157,7 @@ Public Class frmTripLocations
             Cursor.Current = Cursors.WaitCursor
             If OpenDatabase() Then
                 Dim sqlCmd As New SqlCeCommand("DELETE FROM TripLocation WHERE Name=@Name", g_sqlConn)
-                sqlCmd.Parameters.Add(New SqlCeParameter("@Name", txtEntry.Text))
+                sqlCmd.Parameters.Add(New SqlCeParameter("@Name", lstLocations.SelectedItem))
                 If sqlCmd.ExecuteNonQuery() <> 1 Then Err.Raise(100, , "Internal error: Entry could not be removed.")
             End If
             FillList()

@@ -119,10 +119,12 @@ Public Class frmTripTotals
                             If Not (IsDBNull(command.ExecuteScalar)) Then
                                 fBusiness = command.ExecuteScalar
                             End If
+                            command.Dispose()
                             command = New SqlServerCe.SqlCeCommand(sql1 & "0", g_sqlConn)
                             If Not (IsDBNull(command.ExecuteScalar)) Then
                                 fPersonal = command.ExecuteScalar
                             End If
+                            command.Dispose()
 
                             sText = Format(dtDateTo, "MMM yyyy")
                             s = .MeasureString(sText, font)
@@ -171,6 +173,9 @@ Public Class frmTripTotals
                         s = .MeasureString(sText, font)
                         .DrawString(sText, font, brush, left3 + width1 - s.Width, fMonth)
                     End With
+                    pen.Dispose()
+                    font.Dispose()
+                    brush.Dispose()
                 End If
             Catch ex As SqlServerCe.SqlCeException
                 MessageBox.Show(ex.Message, "Trip Mate")

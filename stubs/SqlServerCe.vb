@@ -142,6 +142,10 @@ Namespace System.Data.SqlServerCe
                 Throw Wrap(ex)
             End Try
         End Function
+
+        Public Sub Dispose()
+            Inner.Dispose()
+        End Sub
     End Class
 
     Public Class SqlCeDataReader
