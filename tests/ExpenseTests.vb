@@ -19,6 +19,12 @@ Public Class ExpenseTests
         Assert.False(g_frmExpenseNotes.butAdd.Enabled Or g_frmExpenseNotes.butOK.Enabled)
         g_frmExpenseNotes.txtEntry.Text = "   "
         Assert.False(g_frmExpenseNotes.butAdd.Enabled Or g_frmExpenseNotes.butOK.Enabled)
+        g_frmExpenseNotes.txtEntry.Text = "Tolls"
+        g_frmExpenseNotes.butAdd.PerformClick()
+        ' A name not in the list highlights the nearest one, which Remove removes.
+        g_frmExpenseNotes.txtEntry.Text = "Parking"
+        Assert.Empty(Answering(Sub() g_frmExpenseNotes.butRemove.PerformClick()))
+        Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM ExpenseNotes"))
         g_frmExpenseNotes.txtEntry.Text = "Fuel"
         g_frmExpenseNotes.butAdd.PerformClick()
         g_frmExpenseNotes.butOK.PerformClick()
@@ -42,6 +48,15 @@ Public Class ExpenseTests
         Answering(Sub() g_frmExpenseLog.mnuEdit_Remove.PerformClick(), "OK")
         Assert.Equal(0, g_dtExpense.Rows.Count)
         Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM ExpenseLog"))
+
+        ' Created and edited where the decimal separator is a comma.
+        InCulture("de-DE", Sub()
+                               g_frmExpenseLog.mnuEdit_Create.PerformClick()
+                               Assert.Empty(Answering(Sub() EditExpense("Parking", "4,5").butOK.PerformClick()))
+                               g_frmExpenseLog.mnuEdit_Edit.PerformClick()
+                               Assert.Empty(Answering(Sub() EditExpense("Parking", "4,75").butOK.PerformClick()))
+                           End Sub)
+        Assert.Equal(4.75D, Scalar("SELECT Cost FROM ExpenseLog"))
     End Sub
 
     <Fact>

@@ -72,6 +72,11 @@ Public Class LogTests
         ClickRow(g_frmExpenseLog.grdExpense, 1)
         g_frmExpenseLog.mnuEdit_Edit.PerformClick()
         Assert.Equal("Wash", g_frmExpenseEdit.txtNotes.Text)
+        ' Saved with its date unchanged, it stays the highlighted entry.
+        g_frmExpenseEdit.txtCost.Text = "6"
+        Save(g_frmExpenseEdit.butOK, 1)
+        Assert.Equal(1, g_frmExpenseLog.grdExpense.CurrentRowIndex)
+        g_frmExpenseLog.mnuEdit_Edit.PerformClick()
         Save(g_frmExpenseEdit.butOK, 5)
         Open(g_frmExpenseLog)
         ClickRow(g_frmExpenseLog.grdExpense, 2)

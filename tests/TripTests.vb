@@ -29,6 +29,13 @@ Public Class TripTests
         Open(g_frmTripEdit)
         Assert.Equal("1,030.0", g_frmTripEdit.txtMileageStart.Text)
         Assert.Equal("Work", g_frmTripEdit.txtFrom.Text)
+
+        ' Where the decimal separator is a comma, a reading with a fraction saves too. A saved trip
+        ' is found again by the second it was changed in.
+        Threading.Thread.Sleep(1000)
+        InCulture("de-DE", Sub() Assert.Empty(Answering(Sub() EditTrip(0, "Work", "Shop", "1040,5").butOK.PerformClick())))
+        Assert.Equal(1040.5, Scalar("SELECT Finish FROM TripLog WHERE LocationTo='Shop'"))
+        Assert.Equal(1040.5, Scalar("SELECT Odometer FROM Vehicle"))
     End Sub
 
     <Fact>
@@ -43,6 +50,12 @@ Public Class TripTests
         Assert.False(g_frmTripLocations.butAdd.Enabled Or g_frmTripLocations.butOK.Enabled)
         g_frmTripLocations.txtEntry.Text = "   "
         Assert.False(g_frmTripLocations.butAdd.Enabled Or g_frmTripLocations.butOK.Enabled)
+        g_frmTripLocations.txtEntry.Text = "Gym"
+        g_frmTripLocations.butAdd.PerformClick()
+        ' A name not in the list highlights the nearest one, which Remove removes.
+        g_frmTripLocations.txtEntry.Text = "Garage"
+        Assert.Empty(Answering(Sub() g_frmTripLocations.butRemove.PerformClick()))
+        Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM TripLocation"))
         g_frmTripLocations.txtEntry.Text = "Office"
         g_frmTripLocations.butAdd.PerformClick()
         g_frmTripLocations.txtEntry.Text = "OFFICE"

@@ -96,6 +96,17 @@ Public Module Ui
         Return Nothing
     End Function
 
+    ''' <summary>Runs the action under another culture, as on a device set to that region.</summary>
+    Public Sub InCulture(ByVal cCulture As String, ByVal action As Action)
+        Dim ciWas As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(cCulture)
+        Try
+            action()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = ciWas
+        End Try
+    End Sub
+
     ''' <summary>A path for a new file in this run's temporary folder.</summary>
     Public Function TempPath(ByVal cName As String) As String
         Dim cDir As String = Path.Combine(Path.GetTempPath(), "TripMateTests." & Process.GetCurrentProcess.Id)

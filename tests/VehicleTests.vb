@@ -69,14 +69,24 @@ Public Class VehicleTests
 
     <Fact>
     Public Sub VehicleNotesAreSavedAndShownAgain()
-        NewDatabase()
+        Dim cDB As String = NewDatabase()
         UseVehicle("Car")
         g_frmNotes = Open(New frmNotes)
         g_frmNotes.txtNotes.Text = "Oil changed; tyres 'new'"
+        ' While the database cannot be opened, the form stays with the notes typed.
+        g_sqlConn.ConnectionString = "Data Source=" & TempPath("Gone.sdf")
+        Assert.Equal(1, Answering(Sub() g_frmNotes.butOK.PerformClick()).Count)
+        Assert.True(g_frmNotes.Visible)
+        g_sqlConn.ConnectionString = "Data Source=" & cDB
         g_frmNotes.butOK.PerformClick()
         Assert.False(g_frmNotes.Visible)
         Open(g_frmNotes)
         Assert.Equal("Oil changed; tyres 'new'", g_frmNotes.txtNotes.Text)
+
+        ' A vehicle record that is gone is told once, not again on the next activation.
+        g_frmNotes.Close()
+        Scalar("DELETE FROM Vehicle")
+        Assert.Equal({"Internal error: Vehicle information not found."}, Answering(Sub() Open(g_frmNotes)))
     End Sub
 
     <Fact>
