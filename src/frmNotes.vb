@@ -175,8 +175,8 @@ Public Class frmNotes
             If modCommon.OpenDatabase Then
 
                 ' Notes are trimmed and single quotes doubled so the text stays inside its SQL
-                ' literal.
-                sqlcmd = New SqlCeCommand("UPDATE Vehicle SET Notes='" & txtNotes.Text.Trim.Replace("'", "''") & "',DateChanged='" & Now.ToString & "' WHERE VehicleID=" & modCommon.g_iVehicleID, modCommon.g_sqlConn)
+                ' literal, and the time is written in the invariant format whatever the region.
+                sqlcmd = New SqlCeCommand("UPDATE Vehicle SET Notes='" & txtNotes.Text.Trim.Replace("'", "''") & "',DateChanged='" & Now.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo) & "' WHERE VehicleID=" & modCommon.g_iVehicleID, modCommon.g_sqlConn)
                 iRowsAffected = sqlcmd.ExecuteNonQuery()
 
                 ' Exactly one row must match the vehicle ID; zero rows is reported as an error.

@@ -94,6 +94,10 @@ Public Class VehicleTests
         Dim cDB As String = NewDatabase()
         UseVehicle("Car")
         UseVehicle("Van")
+        ' Notes saved where dates are written day first still leave a database that exports.
+        g_frmNotes = Open(New frmNotes)
+        g_frmNotes.txtNotes.Text = "Tyres"
+        InCulture("de-DE", Sub() g_frmNotes.butOK.PerformClick())
         Dim cExport As String = TempPath("Export.xml")
         Dim frm As New frmMain
         Dim lstShown As List(Of String) = Answering(Sub() frm.mnuSettings_Export.PerformClick(), cExport, "OK")
