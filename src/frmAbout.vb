@@ -55,6 +55,7 @@ Public Class frmAbout
         rectDest = New Rectangle(0, 0, Me.Width, Me.Height)
         rectSource = New Rectangle(0, 0, m_bit.Width, m_bit.Height)
         g.DrawImage(m_bit, rectDest, rectSource, GraphicsUnit.Pixel)
+        m_bit.Dispose()
 
         m_bit = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(g_cApp_Name & ".TripMate.gif")) 'Load the logo
         imgAttr = New System.Drawing.Imaging.ImageAttributes
@@ -66,6 +67,8 @@ Public Class frmAbout
             rectDest = New Rectangle(CInt((Me.Width - .Width) / 2), 18, .Width, .Height)
             e.Graphics.DrawImage(m_bit, rectDest, 0, 0, .Width, .Height, GraphicsUnit.Pixel, imgAttr)
         End With
+        m_bit.Dispose()
+        imgAttr.Dispose()
 
         'Draw the TXT lines.
         fr = New Drawing.Font("Microsoft Sans Serif", 9, FontStyle.Regular)
@@ -151,6 +154,8 @@ Public Class frmAbout
             g.DrawString(cPath, fr, myBrush, 9, 261)
             g.DrawString(cFName, fr, myBrush, 18, 273)
         End If
+        fr.Dispose()
+        myBrush.Dispose()
         g = Nothing
 
         Cursor.Current = Cursors.Default
