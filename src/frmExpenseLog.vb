@@ -18,6 +18,7 @@ Public Class frmExpenseLog
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
+        m_LogGrid = New LogGrid(grdExpense)
 
     End Sub
 
@@ -126,29 +127,9 @@ Public Class frmExpenseLog
 
 	
     '   ----------------------------------------------------------------------
-    '   Under Mono a read-only grid whose table gains or loses a row can fail to follow it, and
-    '   from then on it no longer moves its current row, so the grid lets go of its table while a
-    '   row goes in or out, and takes it back after.
+    '   Keeps the grid working under Mono as rows go in and out, and stops the keys it fails on.
 
-    Private WithEvents m_dtShown As DataTable
-
-    Private Sub grdExpense_DataSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdExpense.DataSourceChanged
-        If Not grdExpense.DataSource Is Nothing Then m_dtShown = grdExpense.DataSource
-    End Sub
-
-    Private Sub m_dtShown_RowChanging(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanging, m_dtShown.RowDeleting
-        If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Delete Then
-            ' The grid keeps its selected rows through a new binding, so they are cleared first.
-            For i As Integer = 0 To m_dtShown.Rows.Count - 1
-                grdExpense.UnSelect(i)
-            Next
-            grdExpense.DataSource = Nothing
-        End If
-    End Sub
-
-    Private Sub m_dtShown_RowChanged(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanged, m_dtShown.RowDeleted
-        If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Delete Then grdExpense.DataSource = m_dtShown
-    End Sub
+    Private m_LogGrid As LogGrid
 
     '   ----------------------------------------------------------------------
     '   Highlight current cell selection
@@ -269,11 +250,10 @@ Public Class frmExpenseLog
     End Property
 
     '   ----------------------------------------------------------------------
-    '   Under Mono the read-only grid still drops its selected rows from the list on Delete, and
-    '   the keys that move its current cell fail while it shows no rows, so those keys stop here.
+    '   Keys that the grid fails on under Mono stop here.
 
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
-        If grdExpense.ContainsFocus And (keyData = Keys.Delete Or (grdExpense.VisibleRowCount = 0 And (keyData And Keys.Alt) = 0)) Then Return True
+        If m_LogGrid.KeyStops(keyData) Then Return True
         Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 

@@ -11,6 +11,7 @@ Public Class frmTripLog
     Public Sub New()
         MyBase.New()
         InitializeComponent()
+        m_LogGrid = New LogGrid(grdTrip)
     End Sub
 
     Private Sub frmTripLog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -82,28 +83,8 @@ Public Class frmTripLog
         Cursor.Current = crOriginalCursor
     End Sub
 
-    ' Under Mono a read-only grid whose table gains or loses a row can fail to follow it, and from
-    ' then on it no longer moves its current row, so the grid lets go of its table while a row
-    ' goes in or out, and takes it back after.
-    Private WithEvents m_dtShown As DataTable
-
-    Private Sub grdTrip_DataSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdTrip.DataSourceChanged
-        If Not grdTrip.DataSource Is Nothing Then m_dtShown = grdTrip.DataSource
-    End Sub
-
-    Private Sub m_dtShown_RowChanging(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanging, m_dtShown.RowDeleting
-        If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Delete Then
-            ' The grid keeps its selected rows through a new binding, so they are cleared first.
-            For i As Integer = 0 To m_dtShown.Rows.Count - 1
-                grdTrip.UnSelect(i)
-            Next
-            grdTrip.DataSource = Nothing
-        End If
-    End Sub
-
-    Private Sub m_dtShown_RowChanged(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles m_dtShown.RowChanged, m_dtShown.RowDeleted
-        If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Delete Then grdTrip.DataSource = m_dtShown
-    End Sub
+    ' Keeps the grid working under Mono as rows go in and out, and stops the keys it fails on.
+    Private m_LogGrid As LogGrid
 
     Private Sub grdTrip_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdTrip.CurrentCellChanged
         grdTrip.Select(grdTrip.CurrentRowIndex)
@@ -186,10 +167,9 @@ Public Class frmTripLog
         End Set
     End Property
 
-    ' Under Mono the read-only grid still drops its selected rows from the list on Delete, and the
-    ' keys that move its current cell fail while it shows no rows, so those keys stop here.
+    ' Keys that the grid fails on under Mono stop here.
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
-        If grdTrip.ContainsFocus And (keyData = Keys.Delete Or (grdTrip.VisibleRowCount = 0 And (keyData And Keys.Alt) = 0)) Then Return True
+        If m_LogGrid.KeyStops(keyData) Then Return True
         Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
