@@ -28,7 +28,7 @@ Public Class frmMain
     Private m_bBorderShowing As Boolean = False
     Private m_cVehicleButton As String
     Private m_aiCol(1) As Integer
-    Const m_iNAME_X1 As Integer = 47
+    Private Const m_iNAME_X1 As Integer = 47
 
     Private Const m_iNAME_X2 As Integer = 161
     Private m_aiRow(5) As Integer
@@ -151,7 +151,7 @@ Public Class frmMain
             dExpDate = GetID()
         End If
 
-        'Setup the datbase name
+        'Setup the database name
         If CheckDBFName() Then
             ' If a monthly cleanup is due, CleanTest hands control to the timer. That path loads
             ' the vehicle itself after CleanDB.
@@ -332,7 +332,7 @@ Public Class frmMain
             .DrawImage(bmp, 0, 0)
 
             ' Import, Select and Create are visible only on the NO_DB screen.
-            Dim bVisible As Boolean = CBool(IIf(g_iScreenState = SCREEN_STATE_NO_DB, True, False))
+            Dim bVisible As Boolean = (g_iScreenState = SCREEN_STATE_NO_DB)
             butImport.Visible = bVisible
             butSelect.Visible = bVisible
             butCreate.Visible = bVisible
@@ -598,7 +598,7 @@ Public Class frmMain
     ''' Preferences, Notes and Export need a selected vehicle.
     ''' </summary>
     Private Sub mnuSettings_Popup(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSettings.Popup
-        Dim bVisible As Boolean = CBool(IIf(g_iVehicleID > 0, True, False))
+        Dim bVisible As Boolean = (g_iVehicleID > 0)
         mnuSettings_Pref.Enabled = bVisible
         mnuSettings_Notes.Enabled = bVisible
         mnuSettings_Export.Enabled = bVisible
@@ -616,7 +616,7 @@ Public Class frmMain
                 iCol = 1
             End If
             If iCol >= 0 Then
-                For i As Integer = 0 To 5
+                For i As Integer = 0 To m_aiRow.Length - 1
                     If e.Y > m_aiRow(i) And e.Y < m_aiRow(i) + m_iBORDER_HEIGHT Then
                         iRow = i
                         Exit For
@@ -748,7 +748,7 @@ Public Class frmMain
             ' The border is drawn on screen only and is not kept by Paint, so erasing means
             ' repainting the area. DrawRectangle covers width + 1 by height + 1 pixels, so the
             ' invalidated area is one pixel larger than the tile in each direction.
-            Dim rc As New Rectangle(iCol, iRow, iBorderWidth + 1, 33)
+            Dim rc As New Rectangle(iCol, iRow, iBorderWidth + 1, m_iBORDER_HEIGHT + 1)
             Me.Invalidate(rc)
             m_bBorderShowing = False
         End If
@@ -756,7 +756,6 @@ Public Class frmMain
 
     Private Sub SetVehicle()
         Dim sqcmd As SqlCeCommand
-        Dim iRows As Integer
         Try
             If OpenDatabase() Then
                 sqcmd = New SqlCeCommand("SELECT VehicleID FROM LastVehicle", g_sqlConn)
@@ -780,9 +779,9 @@ Public Class frmMain
                     ' LastVehicle is rewritten as a single row. It holds 0 when the database has
                     ' no vehicles.
                     sqcmd = New SqlCeCommand("DELETE FROM LastVehicle", g_sqlConn)
-                    iRows = sqcmd.ExecuteNonQuery
+                    sqcmd.ExecuteNonQuery()
                     sqcmd = New SqlCeCommand("INSERT INTO LastVehicle (VehicleID) VALUES (" & g_iVehicleID & ")", g_sqlConn)
-                    iRows = sqcmd.ExecuteNonQuery
+                    sqcmd.ExecuteNonQuery()
                 End If
 
                 If g_iVehicleID > 0 Then
@@ -892,9 +891,9 @@ Public Class frmMain
                 ' 13 months back. Run in March 2005, rows dated before 01-Feb-2004 are deleted.
                 sCutoffDate = Format(Now.AddMonths(-13), "01-MMM-yyyy")
                 Dim sqlCmd As New SqlCeCommand("DELETE FROM TripLog WHERE Date<'" & sCutoffDate & "'", g_sqlConn)
-                Dim iRows As Integer = sqlCmd.ExecuteNonQuery()
+                sqlCmd.ExecuteNonQuery()
                 sqlCmd = New SqlCeCommand("DELETE FROM ExpenseLog WHERE Date<'" & sCutoffDate & "'", g_sqlConn)
-                iRows = sqlCmd.ExecuteNonQuery()
+                sqlCmd.ExecuteNonQuery()
                 CloseDatabase()
             End If
             'Database is compacted (the only way to compact a SQLCE database 
@@ -939,19 +938,19 @@ Public Class frmMain
         Dim bSuccess As Boolean = False
         Try
             Dim targetDatabase As String
-            Dim sourceConnectionString, targetConnectionString As String
-            sourceConnectionString = g_cDB_FName
+            Dim sourceDatabase, targetConnectionString As String
+            sourceDatabase = g_cDB_FName
             targetDatabase = g_cDB_FName & ".tmp"
 
             ' Compact writes a new file from the source, which must not be open. The original is
             ' then deleted and the .tmp copy renamed into its place.
-            sqlEngine = New SqlCeEngine("Data Source=" & sourceConnectionString)
+            sqlEngine = New SqlCeEngine("Data Source=" & sourceDatabase)
             targetConnectionString = "Data Source=" & targetDatabase
             sqlEngine.Compact(targetConnectionString)
             sqlEngine.Dispose()
 
-            File.Delete(sourceConnectionString)
-            File.Move(targetDatabase, sourceConnectionString)
+            File.Delete(sourceDatabase)
+            File.Move(targetDatabase, sourceDatabase)
             bSuccess = True
         Catch ex As SqlCeException
             MessageBox.Show(ex.Message, "Trip Mate")
@@ -963,7 +962,7 @@ Public Class frmMain
         Return bSuccess
     End Function
 
-    Private Sub mnuSettings_Data_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSettings_Import.Click
+    Private Sub mnuSettings_Import_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSettings_Import.Click
         ImportDatabase()
     End Sub
 
