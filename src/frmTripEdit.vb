@@ -49,13 +49,13 @@ Public Class frmTripEdit
 
     ' ********************************************************************************************
     '
-    ' Sub:          frmTripLog_Load
+    ' Sub:          frmTripEdit_Load
     ' Purpose:      Basic form set up
     ' Arguments:    Standard Vb form
     ' Returns:      Nothing
     '
     ' ********************************************************************************************
-    Private Sub frmTripLog_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub frmTripEdit_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
         Me.Text = "Trip Mate"
 
@@ -74,7 +74,6 @@ Public Class frmTripEdit
     Private Sub frmTripEdit_Activated(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Activated
 
         Dim cmdSql As SqlCeCommand
-        Dim cmdSql2 As SqlCeCommand
         Dim dtrReader As SqlCeDataReader
         Dim sqlcEx As SqlCeException
         Dim ex As Exception
@@ -86,7 +85,7 @@ Public Class frmTripEdit
             Try
 
                 ' An ID above zero edits an existing entry, and -1 or 0 creates a new one.
-                lblHeading.Text = CStr(IIf(m_iTripLogID > 0, "Edit", "Create") & " Log Entry")
+                lblHeading.Text = IIf(m_iTripLogID > 0, "Edit", "Create") & " Log Entry"
 
                 mnuName.Text = "   < " & g_cVehicleName & " >"
 
@@ -108,8 +107,8 @@ Public Class frmTripEdit
                                 txtTime.Text = Format(.Item("Date"), "h:mm tt")
                                 txtFrom.Text = .Item("LocationFrom")
                                 txtTo.Text = .Item("LocationTo")
-                                txtMileageStart.Text = CStr(Format(.Item("Start"), "#,##0.0"))
-                                txtMileageFinish.Text = CStr(Format(.Item("Finish"), "#,##0.0"))
+                                txtMileageStart.Text = Format(.Item("Start"), "#,##0.0")
+                                txtMileageFinish.Text = Format(.Item("Finish"), "#,##0.0")
                                 .Close()
                             End With
                         Else
@@ -138,9 +137,9 @@ Public Class frmTripEdit
                         End With
 
                         ' Get Current Odometer reading
-                        cmdSql2 = New SqlCeCommand("SELECT Odometer FROM Vehicle WHERE VehicleID=" & g_iVehicleID, g_sqlConn)
+                        cmdSql = New SqlCeCommand("SELECT Odometer FROM Vehicle WHERE VehicleID=" & g_iVehicleID, g_sqlConn)
                         ' A new trip's start reading defaults to the vehicle's current odometer.
-                        txtMileageStart.Text = CStr(Format(cmdSql2.ExecuteScalar(), "#,##0.0"))
+                        txtMileageStart.Text = Format(cmdSql.ExecuteScalar(), "#,##0.0")
                         txtNotes.Text = ""
                         ctlDatePicker.Value = Now()
                         txtTime.Text = Format(Now(), "h:mm tt")
@@ -308,16 +307,16 @@ Public Class frmTripEdit
 
     ' ********************************************************************************************
     '
-    ' Sub:          frmLogEdit_Closing
+    ' Sub:          frmTripEdit_Closing
     ' Purpose:      Check user wants to save changes if dirty
     ' Arguments:    Standard event arguments
     ' Returns:      Nothing
     '
     ' ********************************************************************************************
-    Private Sub frmLogEdit_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
+    Private Sub frmTripEdit_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
 
         Dim iRet As Integer
-        Dim lCancel As Boolean = False
+        Dim bCancel As Boolean = False
 
         ' Closing is always cancelled and the form is only hidden, so the same instance is reused
         ' for the next trip.
@@ -333,16 +332,16 @@ Public Class frmTripEdit
                 Case DialogResult.Yes
                     ' If the save fails, the form stays open so the entry can be corrected.
                     If Not DoSave() Then
-                        lCancel = True
+                        bCancel = True
                     End If
                 Case DialogResult.No        ' Do nothing
                 Case DialogResult.Cancel    ' Mark for Cancel
-                    lCancel = True
+                    bCancel = True
             End Select
 
         End If
 
-        If Not lCancel Then
+        If Not bCancel Then
             Me.Hide()
         End If
 
@@ -371,14 +370,15 @@ Public Class frmTripEdit
 
         Dim bRet As Boolean = False
         Dim cErr As String = ""
-        ' An ID above zero means update, and -1 or 0 means insert. bNewEntry is False only for an
-        ' ID of exactly 0, and that choice selects between the two notices in Finally.
-        Dim bFirstEntry As Boolean = IIf(m_iTripLogID > 0, False, True)
-        Dim bNewEntry As Boolean = IIf(m_iTripLogID = 0, False, True)
+        ' An ID above zero means update, and -1 or 0 means insert. The trip log passes -1 or an
+        ' ID, the main screen's Add to Log 0, and that choice selects between the two notices in
+        ' Finally.
+        Dim bFirstEntry As Boolean = (m_iTripLogID <= 0)
+        Dim bFromTripLog As Boolean = (m_iTripLogID <> 0)
         Dim dtDate As Date
         Dim fNewOdo, fStart, fFinish As Single
         Dim cMyError As String
-        Dim cndSql As SqlCeCommand
+        Dim cmdSql As SqlCeCommand
         Dim dtrRow As DataRow
         Dim iRows As Integer
         Dim cTimeStamp As String
@@ -417,11 +417,10 @@ Public Class frmTripEdit
                 cTimeStamp = Now.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo)
 
                 ' Build SQL as required
-                cndSql = New SqlCeCommand
                 If Not bFirstEntry Then     ' Update existing entry
                     ' Dates go into the SQL in the invariant format and the readings as parameters,
                     ' so the text does not depend on the device's regional settings.
-                    cndSql = New SqlCeCommand("UPDATE TripLog SET VehicleID=" & g_iVehicleID & _
+                    cmdSql = New SqlCeCommand("UPDATE TripLog SET VehicleID=" & g_iVehicleID & _
                                             ",Date='" & dtDate.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo) & _
                                             "',LocationFrom=@LocationFrom" & _
                                             ",LocationTo=@LocationTo" & _
@@ -432,17 +431,17 @@ Public Class frmTripEdit
                                             ",DateChanged='" & cTimeStamp & "'" & _
                                             " WHERE TripLogID=" & m_iTripLogID, _
                                             g_sqlConn)
-                    cndSql.Parameters.Add(New SqlCeParameter("@LocationFrom", txtFrom.Text.Trim))
-                    cndSql.Parameters.Add(New SqlCeParameter("@LocationTo", txtTo.Text.Trim))
-                    cndSql.Parameters.Add(New SqlCeParameter("@Notes", txtNotes.Text.Trim))
-                    cndSql.Parameters.Add(New SqlCeParameter("@Start", CDec(fStart)))
-                    cndSql.Parameters.Add(New SqlCeParameter("@Finish", CDec(fFinish)))
-                    iRows = cndSql.ExecuteNonQuery()
+                    cmdSql.Parameters.Add(New SqlCeParameter("@LocationFrom", txtFrom.Text.Trim))
+                    cmdSql.Parameters.Add(New SqlCeParameter("@LocationTo", txtTo.Text.Trim))
+                    cmdSql.Parameters.Add(New SqlCeParameter("@Notes", txtNotes.Text.Trim))
+                    cmdSql.Parameters.Add(New SqlCeParameter("@Start", CDec(fStart)))
+                    cmdSql.Parameters.Add(New SqlCeParameter("@Finish", CDec(fFinish)))
+                    iRows = cmdSql.ExecuteNonQuery()
                     ' Exactly one row must change. Anything else raises an error, the message is
                     ' shown, and the form stays open.
                     If iRows <> 1 Then Err.Raise(100, , "Internal error: Log entry could not be saved.")
                 Else                        ' Create new entry: Everything new
-                    cndSql = New SqlCeCommand("INSERT INTO TripLog (VehicleID,Date,LocationFrom,LocationTo,Notes,BusinessUse,Start,Finish,DateChanged) VALUES (" & _
+                    cmdSql = New SqlCeCommand("INSERT INTO TripLog (VehicleID,Date,LocationFrom,LocationTo,Notes,BusinessUse,Start,Finish,DateChanged) VALUES (" & _
                                             g_iVehicleID & ",'" & dtDate.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo) & _
                                             "',@LocationFrom" & _
                                             ",@LocationTo" & _
@@ -451,46 +450,44 @@ Public Class frmTripEdit
                                             ",@Start" & _
                                             ",@Finish" & _
                                             ",'" & cTimeStamp & "')", g_sqlConn)
-                    cndSql.Parameters.Add(New SqlCeParameter("@LocationFrom", txtFrom.Text.Trim))
-                    cndSql.Parameters.Add(New SqlCeParameter("@LocationTo", txtTo.Text.Trim))
-                    cndSql.Parameters.Add(New SqlCeParameter("@Notes", txtNotes.Text.Trim))
-                    cndSql.Parameters.Add(New SqlCeParameter("@Start", CDec(fStart)))
-                    cndSql.Parameters.Add(New SqlCeParameter("@Finish", CDec(fFinish)))
-                    iRows = cndSql.ExecuteNonQuery()
+                    cmdSql.Parameters.Add(New SqlCeParameter("@LocationFrom", txtFrom.Text.Trim))
+                    cmdSql.Parameters.Add(New SqlCeParameter("@LocationTo", txtTo.Text.Trim))
+                    cmdSql.Parameters.Add(New SqlCeParameter("@Notes", txtNotes.Text.Trim))
+                    cmdSql.Parameters.Add(New SqlCeParameter("@Start", CDec(fStart)))
+                    cmdSql.Parameters.Add(New SqlCeParameter("@Finish", CDec(fFinish)))
+                    iRows = cmdSql.ExecuteNonQuery()
                     If iRows <> 1 Then Err.Raise(100, , "Internal error: Log entry could not be saved.")
 
                     ' The new row's TripLogID is read back by matching the DateChanged value just
                     ' written by the insert.
-                    cndSql = New SqlCeCommand("SELECT TripLogID FROM TripLog WHERE DateChanged='" & cTimeStamp & "'", g_sqlConn)
-                    If Not IsDBNull(cndSql.ExecuteScalar()) Then m_iTripLogID = CInt(cndSql.ExecuteScalar())
+                    cmdSql = New SqlCeCommand("SELECT TripLogID FROM TripLog WHERE DateChanged='" & cTimeStamp & "'", g_sqlConn)
+                    If Not IsDBNull(cmdSql.ExecuteScalar()) Then m_iTripLogID = CInt(cmdSql.ExecuteScalar())
                 End If
 
                 ' Update vehicle with new odometer entry
                 fNewOdo = 0
-                cndSql = New SqlCeCommand("SELECT Odometer FROM Vehicle WHERE VehicleID=" & g_iVehicleID, g_sqlConn)
-                If Not IsDBNull(cndSql.ExecuteScalar()) Then
-                    fNewOdo = CSng(cndSql.ExecuteScalar())
+                cmdSql = New SqlCeCommand("SELECT Odometer FROM Vehicle WHERE VehicleID=" & g_iVehicleID, g_sqlConn)
+                If Not IsDBNull(cmdSql.ExecuteScalar()) Then
+                    fNewOdo = CSng(cmdSql.ExecuteScalar())
                 End If
 
                 ' The vehicle odometer only moves up. Editing an older trip with a lower finish
                 ' leaves it as it is, and a null odometer counts as 0.
                 If fFinish > fNewOdo Then
-                    cndSql = New SqlCeCommand("UPDATE Vehicle SET Odometer=@Odometer" & _
+                    cmdSql = New SqlCeCommand("UPDATE Vehicle SET Odometer=@Odometer" & _
                                             ",DateChanged='" & Now.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo) & "'" & _
                                             " WHERE VehicleID=" & g_iVehicleID, g_sqlConn)
-                    cndSql.Parameters.Add(New SqlCeParameter("@Odometer", CDec(fFinish)))
-                    iRows = cndSql.ExecuteNonQuery()
+                    cmdSql.Parameters.Add(New SqlCeParameter("@Odometer", CDec(fFinish)))
+                    iRows = cmdSql.ExecuteNonQuery()
                     If iRows <> 1 Then Err.Raise(100, , "Internal error: Odometer could not be saved.")
                 End If
 
                 ' Update dataset with changes
                 If Not bFirstEntry Then 'It is an update, check if there is a change
-                    Dim oTrip(0) As Object
                     Dim dtrRowExisting As DataRow
                     Dim bRowChanged As Boolean
 
-                    oTrip(0) = m_iTripLogID
-                    dtrRowExisting = g_dtTrip.Rows.Find(oTrip)
+                    dtrRowExisting = g_dtTrip.Rows.Find(m_iTripLogID)
 
                     ' If the trip is not in the cached list, it is added like a new entry.
                     If dtrRowExisting Is Nothing Then
@@ -592,7 +589,7 @@ Public Class frmTripEdit
             If cErr = "" Then
                 ' -1 is passed as the highlight when the cached row was updated in place rather
                 ' than inserted again.
-                If Not bNewEntry Then
+                If Not bFromTripLog Then
                     g_bTripLogChange = True
                 Else
                     g_frmTripLog.HighlightEntry = iListSearchIndex
