@@ -192,7 +192,6 @@ Partial Public Class frmExpenseEdit
         Dim iResult As Integer
         Dim sqlData As SqlCeCommand
         Dim drExpense As DataRow
-        Dim colSearch() As Object
         Dim bChanged As Boolean
         Dim i As Integer
         Dim iLow As Integer, iHigh As Integer
@@ -201,10 +200,10 @@ Partial Public Class frmExpenseEdit
         blnSuccess = False
         strError = ""
         ' Any ID of zero or less is saved as an INSERT.
-        blnNewEntry = IIf(m_iExpenseLogID > 0, False, True)
+        blnNewEntry = (m_iExpenseLogID <= 0)
         ' This is captured before m_iExpenseLogID is overwritten below. Only -1 turns it off,
         ' which picks the change flag over highlighting at the end.
-        blnNewLogEntry = IIf(m_iExpenseLogID = -1, False, True)
+        blnNewLogEntry = (m_iExpenseLogID <> -1)
         Try
             Cursor.Current = Cursors.WaitCursor
             If Not IsDate(txtTime.Text) Then
@@ -228,7 +227,6 @@ Partial Public Class frmExpenseEdit
                 ' Invariant culture keeps the stored text the same whatever the device locale, so
                 ' the lookup by DateChanged matches it.
                 strDateChanged = Now.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo)
-                sqlData = New SqlCeCommand
                 If Not blnNewEntry Then
                     sqlData = New SqlCeCommand("UPDATE ExpenseLog SET VehicleID=" & g_iVehicleID & ",Date='" & dateEntry.ToString(System.Globalization.DateTimeFormatInfo.InvariantInfo) & "',Notes='" & CorrectSQL(txtNotes.Text.Trim) & "',Cost=@Cost,DateChanged='" & strDateChanged & "' WHERE ExpenseLogID=" & m_iExpenseLogID, g_sqlConn)
                     ' The cost goes in as a parameter, so the device's decimal separator stays out
@@ -261,9 +259,8 @@ Partial Public Class frmExpenseEdit
                     End If
                 End If
                 If Not blnNewEntry Then
-                    colSearch = New Object() {m_iExpenseLogID}
                     ' Rows.Find needs ExpenseLogID to be the primary key of g_dtExpense.
-                    drExpense = g_dtExpense.Rows.Find(colSearch)
+                    drExpense = g_dtExpense.Rows.Find(m_iExpenseLogID)
                     ' If the row is not in the in-memory list, it is added as a new row in sorted
                     ' order.
                     If drExpense Is Nothing Then

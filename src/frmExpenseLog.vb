@@ -27,7 +27,7 @@ Public Class frmExpenseLog
     '   ----------------------------------------------------------------------
     '   Render form
 
-    Private Sub frmExpense_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmExpenseLog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '   ----------------------------------------------------------------------
         Me.Text = "Trip Mate"
         '   ----------------------------------------------------------------------
@@ -36,7 +36,7 @@ Public Class frmExpenseLog
     '   ----------------------------------------------------------------------
     '   New form is displayed
 
-    Private Sub frmExpense_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmExpenseLog_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         '   ----------------------------------------------------------------------
         Static iVehicleID As Integer
         '   ----------------------------------------------------------------------
@@ -66,7 +66,7 @@ Public Class frmExpenseLog
 
     Private Sub LoadData()
         '   ----------------------------------------------------------------------
-        Static bHandlers As Boolean
+        Static bStyled As Boolean
         Dim crOriginalCursor As Object
         '   ----------------------------------------------------------------------
         crOriginalCursor = Cursor.Current
@@ -75,7 +75,7 @@ Public Class frmExpenseLog
             If OpenDatabase() Then LoadExpenseData()
             ' The static flag adds the table style and grid font only on the first load; later
             ' loads only refresh the data.
-            If bHandlers = False Then
+            If bStyled = False Then
                 ' Set up styles
                 Dim GridStyle As New DataGridTableStyle
                 ' The grid applies this style only when its MappingName matches the bound table's
@@ -109,7 +109,7 @@ Public Class frmExpenseLog
                     .RowHeadersVisible = False
                     .ReadOnly = True
                 End With
-                bHandlers = True
+                bStyled = True
             End If
             grdExpense.DataSource = g_dtExpense
         Catch ex As SqlCeException
@@ -142,7 +142,7 @@ Public Class frmExpenseLog
     Private Sub mnuEdit_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuEdit.Popup
         ' Edit and Remove are disabled on an empty log, so their handlers always have a current
         ' row to index.
-        Dim bEnabled As Boolean = IIf(g_dtExpense.Rows.Count > 0, True, False)
+        Dim bEnabled As Boolean = (g_dtExpense.Rows.Count > 0)
         mnuEdit_Edit.Enabled = bEnabled
         mnuEdit_Remove.Enabled = bEnabled
     End Sub
@@ -231,7 +231,7 @@ Public Class frmExpenseLog
     End Sub
 
     '   ----------------------------------------------------------------------
-    '   HightlightEntry set method
+    '   HighlightEntry set method
     '       Highlights the particular expense entry specified after an add
 
     Public WriteOnly Property HighlightEntry() As Integer

@@ -194,7 +194,7 @@ Public Class frmExpenseNotes
         End If
 
         ' If the text entry is blank completely, then disable the add button.
-        Dim bEnabled As Boolean = IIf(txtEntry.Text.Trim() <> "", True, False)
+        Dim bEnabled As Boolean = (txtEntry.Text.Trim() <> "")
         butAdd.Enabled = bEnabled
 
         ' OK follows the same rule, so a blank note cannot be sent back to the expense.
@@ -281,7 +281,7 @@ Public Class frmExpenseNotes
         End If
 
         ' Enable the Remove button if any item selected
-        butRemove.Enabled = IIf(lstNotes.SelectedIndex >= 0, True, False)
+        butRemove.Enabled = (lstNotes.SelectedIndex >= 0)
 
     End Sub
 
