@@ -31,15 +31,15 @@ Public Class frmExpenseTotals
             If OpenDatabase() = False Then Exit Sub
 
             'Draw Heading line
-            Dim cBlack As New Pen(Color.Black)
+            Dim penBlack As New Pen(Color.Black)
             With Me.lblHeading
-                e.Graphics.DrawLine(cBlack, .Left, .Top + .Height, .Left + .Width, .Top + .Height)
+                e.Graphics.DrawLine(penBlack, .Left, .Top + .Height, .Left + .Width, .Top + .Height)
             End With
 
             'Display rows
             With e.Graphics
                 Dim font As New Font("Microsoft Sans Serif", 9, FontStyle.Regular)
-                Dim bBlack As New SolidBrush(Color.Black)
+                Dim brushBlack As New SolidBrush(Color.Black)
                 Dim lColOneX As Single = 18
                 Dim lColTwoX As Single = 96
                 Dim lColThreeX As Single = 165
@@ -55,7 +55,6 @@ Public Class frmExpenseTotals
                 Dim fTotalFuelCost As Single = 0
                 Dim fTotalOtherCost As Single = 0
                 Dim cmd As SqlCeCommand
-                Dim sCmdString As String
                 Dim sWhereString As String
                 Dim sDate1 As String
                 Dim sDate2 As String
@@ -66,7 +65,6 @@ Public Class frmExpenseTotals
                 sDate2 = Now.AddMonths(1).Month.ToString & "/1/" & Now.AddMonths(1).Year.ToString
 
                 sWhereString = "SELECT Sum(Cost) FROM ExpenseLog WHERE VehicleID=" & g_iVehicleID & " AND "
-                cmd = New SqlCeCommand
 
                 Dim size As SizeF
 
@@ -75,19 +73,19 @@ Public Class frmExpenseTotals
                 size = .MeasureString(sString, font)
                 ' Right-aligns the text by starting at the column's right edge minus the measured
                 ' width.
-                .DrawString(sString, font, bBlack, lColOneX + lColOneW - size.Width, y)
+                .DrawString(sString, font, brushBlack, lColOneX + lColOneW - size.Width, y)
                 iLineY = CInt(y + size.Height + 3)
-                .DrawLine(cBlack, CInt(lColOneX), iLineY, CInt(lColOneX + lColOneW), iLineY)
+                .DrawLine(penBlack, CInt(lColOneX), iLineY, CInt(lColOneX + lColOneW), iLineY)
 
                 sString = "$ Fuel"
                 size = .MeasureString(sString, font)
-                .DrawString(sString, font, bBlack, lColTwoX + lColTwoW - size.Width, y)
-                .DrawLine(cBlack, CInt(lColTwoX), iLineY, CInt(lColTwoX + lColTwoW), iLineY)
+                .DrawString(sString, font, brushBlack, lColTwoX + lColTwoW - size.Width, y)
+                .DrawLine(penBlack, CInt(lColTwoX), iLineY, CInt(lColTwoX + lColTwoW), iLineY)
 
                 sString = "$ Other"
                 size = .MeasureString(sString, font)
-                .DrawString(sString, font, bBlack, lColThreeX + lColTwoW - size.Width, y)
-                .DrawLine(cBlack, CInt(lColThreeX), iLineY, CInt(lColThreeX + lColTwoW), iLineY)
+                .DrawString(sString, font, brushBlack, lColThreeX + lColTwoW - size.Width, y)
+                .DrawLine(penBlack, CInt(lColThreeX), iLineY, CInt(lColThreeX + lColTwoW), iLineY)
 
                 y += 6
 
@@ -117,7 +115,7 @@ Public Class frmExpenseTotals
                     'Write row
                     sString = Format(dDate, "MMM yyyy")
                     size = .MeasureString(sString, font)
-                    .DrawString(sString, font, bBlack, lColOneX + lColOneW - size.Width, y)
+                    .DrawString(sString, font, brushBlack, lColOneX + lColOneW - size.Width, y)
 
                     ' Zero or negative sums show as a dash, but they still add to the totals.
                     If fFuelCost > 0 Then
@@ -126,7 +124,7 @@ Public Class frmExpenseTotals
                         sString = "-"
                     End If
                     size = .MeasureString(sString, font)
-                    .DrawString(sString, font, bBlack, lColTwoX + lColTwoW - size.Width, y)
+                    .DrawString(sString, font, brushBlack, lColTwoX + lColTwoW - size.Width, y)
 
                     If fOtherCost > 0 Then
                         sString = Format(fOtherCost, "#,##0.00")
@@ -134,7 +132,7 @@ Public Class frmExpenseTotals
                         sString = "-"
                     End If
                     size = .MeasureString(sString, font)
-                    .DrawString(sString, font, bBlack, lColThreeX + lColTwoW - size.Width, y)
+                    .DrawString(sString, font, brushBlack, lColThreeX + lColTwoW - size.Width, y)
 
                     fTotalFuelCost += fFuelCost
                     fTotalOtherCost += fOtherCost
@@ -148,21 +146,21 @@ Public Class frmExpenseTotals
                 iLineY = CInt(y + size.Height + 3)
                 y += 21
 
-                .DrawLine(cBlack, CInt(lColTwoX), iLineY, CInt(lColTwoX + lColTwoW), iLineY)
-                .DrawLine(cBlack, CInt(lColThreeX), iLineY, CInt(lColThreeX + lColTwoW), iLineY)
+                .DrawLine(penBlack, CInt(lColTwoX), iLineY, CInt(lColTwoX + lColTwoW), iLineY)
+                .DrawLine(penBlack, CInt(lColThreeX), iLineY, CInt(lColThreeX + lColTwoW), iLineY)
 
                 'Totals
                 sString = Format(fTotalFuelCost, "$#,##0.00")
                 size = .MeasureString(sString, font)
-                .DrawString(sString, font, bBlack, lColTwoX + lColTwoW - size.Width, y)
+                .DrawString(sString, font, brushBlack, lColTwoX + lColTwoW - size.Width, y)
 
                 sString = Format(fTotalOtherCost, "$#,##0.00")
                 size = .MeasureString(sString, font)
-                .DrawString(sString, font, bBlack, lColThreeX + lColTwoW - size.Width, y)
+                .DrawString(sString, font, brushBlack, lColThreeX + lColTwoW - size.Width, y)
                 font.Dispose()
-                bBlack.Dispose()
+                brushBlack.Dispose()
             End With
-            cBlack.Dispose()
+            penBlack.Dispose()
 
         Catch ex As SqlCeException
             MessageBox.Show(ex.Message, "Trip Mate")

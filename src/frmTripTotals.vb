@@ -40,7 +40,7 @@ Public Class frmTripTotals
             Dim dtDateTo As Date
             Dim font As System.Drawing.Font
             Dim liney As Integer
-            Dim fMonth, fBusiness, fPersonal As Single
+            Dim fRowY, fBusiness, fPersonal As Single
             Dim left1, left2, left3 As Single
             Dim width0, width1 As Single
             Dim fBusinessTotal, fPersonalTotal As Single
@@ -67,27 +67,27 @@ Public Class frmTripTotals
                         left3 = 165
                         width0 = 66
                         width1 = 57
-                        fMonth = 39
+                        fRowY = 39
 
                         sText = "Month"
                         Dim s As SizeF = .MeasureString(sText, font)
                         ' Text is right-aligned in each column: x = left + width - text width, so
                         ' "Month" ends at 18 + 66 = 84.
-                        .DrawString(sText, font, brush, left1 + width0 - s.Width, fMonth)
-                        liney = (CInt(fMonth) + s.Height + 3)
+                        .DrawString(sText, font, brush, left1 + width0 - s.Width, fRowY)
+                        liney = (CInt(fRowY) + s.Height + 3)
                         .DrawLine(pen, CInt(left1), liney, CInt(left1) + width0, liney)
 
                         sText = "Business"
                         s = .MeasureString(sText, font)
-                        .DrawString(sText, font, brush, left2 + width1 - s.Width, fMonth)
+                        .DrawString(sText, font, brush, left2 + width1 - s.Width, fRowY)
                         .DrawLine(pen, CInt(left2), liney, CInt(left2) + width1, liney)
 
                         sText = "Personal"
                         s = .MeasureString(sText, font)
-                        .DrawString(sText, font, brush, left3 + width1 - s.Width, fMonth)
+                        .DrawString(sText, font, brush, left3 + width1 - s.Width, fRowY)
                         .DrawLine(pen, CInt(left3), liney, CInt(left3) + width1, liney)
 
-                        fMonth = fMonth + 6
+                        fRowY = fRowY + 6
                         fBusinessTotal = 0
                         fPersonalTotal = 0
 
@@ -97,15 +97,13 @@ Public Class frmTripTotals
                         sDate1 = Now.AddMonths(1).Month.ToString & "/1/" & Now.AddMonths(1).Year.ToString
                         sql0 = "SELECT Sum(Finish-Start) FROM TripLog WHERE VehicleID=" & g_iVehicleID & " AND "
 
-                        command = New SqlServerCe.SqlCeCommand
-
                         ' Thirteen rows, 0 to 12: the current month back to the same month one
                         ' year earlier.
                         For iMonth = 0 To 12
                             fBusiness = 0
                             fPersonal = 0
                             'Bump for next row
-                            fMonth = fMonth + 15
+                            fRowY = fRowY + 15
 
                             dtDateTo = Now.AddMonths(-iMonth)
 
@@ -128,7 +126,7 @@ Public Class frmTripTotals
 
                             sText = Format(dtDateTo, "MMM yyyy")
                             s = .MeasureString(sText, font)
-                            .DrawString(sText, font, brush, left1 + width0 - s.Width, fMonth)
+                            .DrawString(sText, font, brush, left1 + width0 - s.Width, fRowY)
                             ' A month with no distance shows a dash instead of 0.
                             If (fBusiness > 0) Then
                                 sText = Format(fBusiness, "#,##0")
@@ -136,14 +134,14 @@ Public Class frmTripTotals
                                 sText = "-"
                             End If
                             s = .MeasureString(sText, font)
-                            .DrawString(sText, font, brush, left2 + width1 - s.Width, fMonth)
+                            .DrawString(sText, font, brush, left2 + width1 - s.Width, fRowY)
                             If (fPersonal > 0) Then
                                 sText = Format(fPersonal, "#,##0")
                             Else
                                 sText = "-"
                             End If
                             s = .MeasureString(sText, font)
-                            .DrawString(sText, font, brush, left3 + width1 - s.Width, fMonth)
+                            .DrawString(sText, font, brush, left3 + width1 - s.Width, fRowY)
 
                             ' The totals include all thirteen rows.
                             fBusinessTotal = fBusinessTotal + fBusiness
@@ -154,10 +152,10 @@ Public Class frmTripTotals
                         Next
 
                         ' Rule under the last row, 3 pixels below its text.
-                        liney = (CInt(fMonth) + s.Height + 3)
+                        liney = (CInt(fRowY) + s.Height + 3)
 
                         ' The totals row sits 21 below the last month row.
-                        fMonth = fMonth + 21
+                        fRowY = fRowY + 21
                         .DrawLine(pen, CInt(left2), liney, CInt(left2) + width1, liney)
                         .DrawLine(pen, CInt(left3), liney, CInt(left3) + width1, liney)
 
@@ -165,13 +163,13 @@ Public Class frmTripTotals
                         ' Kilometers.
                         sText = Choose(g_iDistanceUnits, "Miles", "Kilometers") & ":"
                         s = .MeasureString(sText, font)
-                        .DrawString(sText, font, brush, left1 + width0 - s.Width, fMonth)
+                        .DrawString(sText, font, brush, left1 + width0 - s.Width, fRowY)
                         sText = Format(fBusinessTotal, "#,##0")
                         s = .MeasureString(sText, font)
-                        .DrawString(sText, font, brush, left2 + width1 - s.Width, fMonth)
+                        .DrawString(sText, font, brush, left2 + width1 - s.Width, fRowY)
                         sText = Format(fPersonalTotal, "#,##0")
                         s = .MeasureString(sText, font)
-                        .DrawString(sText, font, brush, left3 + width1 - s.Width, fMonth)
+                        .DrawString(sText, font, brush, left3 + width1 - s.Width, fRowY)
                     End With
                     pen.Dispose()
                     font.Dispose()
