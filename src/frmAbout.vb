@@ -19,7 +19,7 @@ Public Class frmAbout
         InitializeComponent()
     End Sub
 
-    Private Sub About_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmAbout_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = "Trip Mate"
     End Sub
 
@@ -32,9 +32,9 @@ Public Class frmAbout
     Private Sub frmAbout_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
 
         Dim g As Graphics = e.Graphics
-        Dim sVersion As String
+        Dim sText As String
         Dim sImagePath As String
-        Dim m_bit As Bitmap
+        Dim bmp As Bitmap
         Dim imgAttr As System.Drawing.Imaging.ImageAttributes
         Dim rectDest As Rectangle
         Dim rectSource As Rectangle
@@ -46,28 +46,27 @@ Public Class frmAbout
         Dim sSerial As String
         Dim cPKCheck As clsPKCheck
         Dim iFNPos As Integer
-        Dim vFNPos As Object
         Dim cPath As String
         Dim cFName As String
 
         'Set the background color and the rectangle region.
-        m_bit = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(g_cApp_Name & ".Background.gif"))
+        bmp = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(g_cApp_Name & ".Background.gif"))
         rectDest = New Rectangle(0, 0, Me.Width, Me.Height)
-        rectSource = New Rectangle(0, 0, m_bit.Width, m_bit.Height)
-        g.DrawImage(m_bit, rectDest, rectSource, GraphicsUnit.Pixel)
-        m_bit.Dispose()
+        rectSource = New Rectangle(0, 0, bmp.Width, bmp.Height)
+        g.DrawImage(bmp, rectDest, rectSource, GraphicsUnit.Pixel)
+        bmp.Dispose()
 
-        m_bit = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(g_cApp_Name & ".TripMate.gif")) 'Load the logo
+        bmp = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(g_cApp_Name & ".TripMate.gif")) 'Load the logo
         imgAttr = New System.Drawing.Imaging.ImageAttributes
         ' Equal low and high keys make only pure white pixels transparent.
         imgAttr.SetColorKey(Color.White, Color.White) 'Set the white background to transparent.
 
         '   Draw the logo image.
-        With m_bit
+        With bmp
             rectDest = New Rectangle(CInt((Me.Width - .Width) / 2), 18, .Width, .Height)
-            e.Graphics.DrawImage(m_bit, rectDest, 0, 0, .Width, .Height, GraphicsUnit.Pixel, imgAttr)
+            e.Graphics.DrawImage(bmp, rectDest, 0, 0, .Width, .Height, GraphicsUnit.Pixel, imgAttr)
         End With
-        m_bit.Dispose()
+        bmp.Dispose()
         imgAttr.Dispose()
 
         'Draw the TXT lines.
@@ -78,11 +77,11 @@ Public Class frmAbout
         With Reflection.Assembly.GetExecutingAssembly.GetName.Version
             ' Revision is shown before Build, unlike the Major.Minor.Build.Revision order of
             ' Version.
-            sVersion = "Version " & .Major.ToString & "." & .Minor.ToString & "." & .Revision.ToString & " - Build " & .Build.ToString
+            sText = "Version " & .Major.ToString & "." & .Minor.ToString & "." & .Revision.ToString & " - Build " & .Build.ToString
         End With
-        sz = g.MeasureString(sVersion, fr)
+        sz = g.MeasureString(sText, fr)
         ' Each line is centred by its measured width, 15 pixels apart from 130 down.
-        g.DrawString(sVersion, fr, myBrush, (Me.Width - sz.Width) / 2, 130)
+        g.DrawString(sText, fr, myBrush, (Me.Width - sz.Width) / 2, 130)
 
         'Serial Number
         sSerial = ""
@@ -98,28 +97,28 @@ Public Class frmAbout
         ' The stored key is not checked here, only turned into a serial.
         sSerial = cPKCheck.GetSerialNumber(1455, sSerial)
         cPKCheck = Nothing
-        sVersion = "Serial Num " & sSerial
-        sz = g.MeasureString(sVersion, fr)
-        g.DrawString(sVersion, fr, myBrush, (Me.Width - sz.Width) / 2, 145)
+        sText = "Serial Num " & sSerial
+        sz = g.MeasureString(sText, fr)
+        g.DrawString(sText, fr, myBrush, (Me.Width - sz.Width) / 2, 145)
 
         'Copyright Line 1
-        sVersion = "Copyright © 2004 Obvomex Inc."
-        sz = g.MeasureString(sVersion, fr)
-        g.DrawString(sVersion, fr, myBrush, (Me.Width - sz.Width) / 2, 160)
+        sText = "Copyright © 2004 Obvomex Inc."
+        sz = g.MeasureString(sText, fr)
+        g.DrawString(sText, fr, myBrush, (Me.Width - sz.Width) / 2, 160)
 
         'Copyright Line 2
-        sVersion = "All rights reserved."
-        sz = g.MeasureString(sVersion, fr)
-        g.DrawString(sVersion, fr, myBrush, (Me.Width - sz.Width) / 2, 175)
+        sText = "All rights reserved."
+        sz = g.MeasureString(sText, fr)
+        g.DrawString(sText, fr, myBrush, (Me.Width - sz.Width) / 2, 175)
 
         'Web Site
-        sVersion = "www.obvomex.com/TripMate"
-        sz = g.MeasureString(sVersion, fr)
-        g.DrawString(sVersion, fr, myBrush, (Me.Width - sz.Width) / 2, 190)
+        sText = "www.obvomex.com/TripMate"
+        sz = g.MeasureString(sText, fr)
+        g.DrawString(sText, fr, myBrush, (Me.Width - sz.Width) / 2, 190)
 
         'Display the current data file name
-        sVersion = "Current database file:"
-        g.DrawString(sVersion, fr, myBrush, 9, 246)
+        sText = "Current database file:"
+        g.DrawString(sText, fr, myBrush, 9, 246)
 
         cFName = ""
         If g_cDB_FName <> "" Then
@@ -127,36 +126,35 @@ Public Class frmAbout
             If iFNPos > 0 Then
                 ' InStrRev is 1-based, so this keeps the text before the last dot. For example,
                 ' "\Data\Trips.db" gives "\Data\Trips".
-                sVersion = g_cDB_FName.Substring(0, iFNPos - 1)
+                sText = g_cDB_FName.Substring(0, iFNPos - 1)
             Else
-                sVersion = g_cDB_FName
+                sText = g_cDB_FName
             End If
         Else
-            sVersion = "None"
+            sText = "None"
         End If
-        sz = g.MeasureString(sVersion, fr)
+        sz = g.MeasureString(sText, fr)
         ' A name wider than the form less the left margin is split at the last directory separator
         ' found searching back from about the middle plus five characters.
         If sz.Width > (Me.Width - 9) Then
-            vFNPos = InStrRev(sVersion, Path.DirectorySeparatorChar, CType(sVersion.Length / 2 + 5, Integer))
-            If vFNPos > 0 Then
+            iFNPos = InStrRev(sText, Path.DirectorySeparatorChar, CType(sText.Length / 2 + 5, Integer))
+            If iFNPos > 0 Then
                 ' The path keeps its separator and gains "...". The name goes on a second line
                 ' indented to 18.
-                cPath = sVersion.Substring(0, CType(vFNPos, Integer)) & "..."
-                cFName = sVersion.Substring(CType(vFNPos, Integer), CType(CType(sVersion.Length, Object) - vFNPos, Integer))
+                cPath = sText.Substring(0, iFNPos) & "..."
+                cFName = sText.Substring(iFNPos, sText.Length - iFNPos)
             End If
         End If
         ' cFName stays empty when the name fits or holds no separator, and then a single line is
         ' drawn.
         If cFName = "" Then
-            g.DrawString(sVersion, fr, myBrush, 9, 264)
+            g.DrawString(sText, fr, myBrush, 9, 264)
         Else
             g.DrawString(cPath, fr, myBrush, 9, 261)
             g.DrawString(cFName, fr, myBrush, 18, 273)
         End If
         fr.Dispose()
         myBrush.Dispose()
-        g = Nothing
 
         Cursor.Current = Cursors.Default
     End Sub
