@@ -33,7 +33,6 @@ Public Class frmAbout
 
         Dim g As Graphics = e.Graphics
         Dim sText As String
-        Dim sImagePath As String
         Dim bmp As Bitmap
         Dim imgAttr As System.Drawing.Imaging.ImageAttributes
         Dim rectDest As Rectangle
@@ -41,7 +40,6 @@ Public Class frmAbout
         Dim fr As System.Drawing.Font
         Dim sz As SizeF
         Dim myBrush As SolidBrush
-        Dim w As Single
         Dim Keys As RegistryKey
         Dim sSerial As String
         Dim cPKCheck As clsPKCheck
